@@ -1,0 +1,307 @@
+Imports System.Data.SqlClient
+Imports BConfiguracion
+Imports LegaliaEnvio
+Imports Legalizacion
+Imports ClasesCompartidasLegalia2
+Imports OpenLDAP
+Partial Public Class frmEntradaDatos
+    Inherits frmBase
+
+    Public Sub CargaLibros()
+        Try
+            If mlform.Modo = enumModo.Normal Then
+
+                ' In Normal mode the filing must be saved first; if Guardar fails or is cancelled,
+                ' no dialog opens and validation is not run.
+                If Not Guardar(True) Then Exit Sub
+
+                ' When the filing is not ready for loading books, Validar runs instead, so the
+                ' user sees what is missing rather than an empty book dialog.
+                If Not mlform.ValidaCargaDeLibros Then
+                    Me.Validar()
+                Else
+                    Dim fcarga As New frmEspecificarLibros
+                    fcarga.WindowState = FormWindowState.Normal
+                    fcarga.StartPosition = FormStartPosition.CenterScreen
+                    fcarga.ShowDialog()
+                End If
+            End If
+            ' A reception filing checks book fingerprints instead of listing books.
+            If mlform.Modo = enumModo.Recepcion Then
+                Dim fhuellas As New frmEspecificarHuellas
+                fhuellas.StartPosition = FormStartPosition.CenterScreen
+                fhuellas.WindowState = FormWindowState.Normal
+                fhuellas.ShowDialog()
+            End If
+            ' Read-only and resend modes open the same book dialog as Normal mode but skip the
+            ' save, since their data is not meant to change.
+            If mlform.Modo = enumModo.SoloLectura Or mlform.Modo = enumModo.SoloReenviar Then
+                If Not mlform.ValidaCargaDeLibros Then
+                    Me.Validar()
+                Else
+                    Dim fcarga As New frmEspecificarLibros
+                    fcarga.WindowState = FormWindowState.Normal
+                    fcarga.StartPosition = FormStartPosition.CenterScreen
+                    fcarga.ShowDialog()
+                End If
+            End If
+        Catch ex As Exception
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+        End Try
+    End Sub
+
+    Public Function Cerrar() As Boolean
+        Dim ret As Boolean = True
+        Try
+            ' A True result means the user cancelled the close over unsaved changes; the form
+            ' stays open and the caller gets False.
+            If CancelarPendienteGuardar() Then
+                Return False
+            Else
+
+                ' mlform is cleared before the toolbar refresh, which is safe only because the
+                ' NoHayLegalizacionCargada branch never reads mlform.Modo.
+                mlform = Nothing
+                Dim titulo As String = Idioma.ObtenerValor("Formularios", frmMDIPrincipal.Name, "Text", "", "")
+                frmMDIPrincipal.Text = titulo
+                ' The pending-save flag is cleared once the filing is dropped, so no unsaved state
+                ' stays attached to a closed filing.
+                PendienteGuardar = False
+                ActivacionIconosBarra(frmEntradaDatos.enumActivacionIconos.NoHayLegalizacionCargada)
+                Me.Close()
+            End If
+        Catch ex As Exception
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+        End Try
+        Return ret
+    End Function
+
+    ''' <summary>
+    ''' Same teardown as Cerrar, but it never asks about unsaved changes. It returns False only if
+    ''' the teardown itself throws.
+    ''' </summary>
+    Public Function CerrarForzando() As Boolean
+        Dim ret As Boolean = True
+        Try
+
+            mlform = Nothing
+            Dim titulo As String = Idioma.ObtenerValor("Formularios", frmMDIPrincipal.Name, "Text", "", "")
+            frmMDIPrincipal.Text = titulo
+            PendienteGuardar = False
+            ActivacionIconosBarra(frmEntradaDatos.enumActivacionIconos.NoHayLegalizacionCargada)
+            Me.Close()
+
+        Catch ex As Exception
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+            ret = False
+        End Try
+        Return ret
+    End Function
+
+    Public Sub EstablecerTitulo()
+        Try
+            ' With no filing loaded, the main window title is left as it is.
+            If mlform Is Nothing Then Exit Sub
+
+            Dim titulo As String = Idioma.ObtenerValor("Formularios", frmMDIPrincipal.Name, "Text", "", "")
+            Dim Modo As String
+            If mlform.Modo = Legalizacion.enumModo.Recepcion Then
+                Modo = Idioma.ObtenerLiteral(IdiomaC.enumLiterales.Recepcion)
+                ' If the language resource has no text for the reception literal, the Spanish word
+                ' is used, so the prefix is never empty.
+                If Modo = String.Empty Then
+                    Modo = "Recepción"
+                End If
+
+                titulo = Modo + " " + titulo
+            End If
+            Dim Titulo2 As String
+            ' The result is "<mode> <base title> - <folder> - <description>", then an optional
+            ' fiscal-year segment, then an optional mode suffix.
+            Titulo2 = titulo + " - " + mlform.Datos.NombreDirectorio
+            Titulo2 += " - " + mlform.Datos.Descripcion
+            ' A fiscal year of 0 means none is set, and the segment is left out, so the title ends
+            ' after the description.
+            If mlform.Datos.Ejercicio <> 0 Then
+                Titulo2 += " - " + Idioma.ObtenerLiteral(IdiomaC.enumLiterales.Ejercicio) + " " + CStr(mlform.Datos.Ejercicio)
+            End If
+            ' Read-only and resend suffixes are joined with a space, not " - ", after the fiscal
+            ' year.
+            If mlform.Modo = enumModo.SoloLectura Then
+                Modo = Idioma.ObtenerLiteral(IdiomaC.enumLiterales.SoloLectura)
+                Titulo2 += " " + Modo
+            End If
+            If mlform.Modo = enumModo.SoloReenviar Then
+                Modo = Idioma.ObtenerLiteral(IdiomaC.enumLiterales.SoloReenviar)
+                Titulo2 += " " + Modo
+            End If
+            frmMDIPrincipal.Text = Titulo2
+        Catch ex As Exception
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar button and the menu item for saving are always switched together, so both entry
+    ''' points agree.
+    ''' </summary>
+    Private Sub ActivacionIconosGuardado(ByVal activacion As Boolean)
+        frmMDIPrincipal.GuardarToolStrip.Enabled = activacion
+        frmMDIPrincipal.SubItemGuardar.Enabled = activacion
+    End Sub
+
+    ''' <summary>
+    ''' Sets menu and toolbar items for one of three states. Each action has a toolbar button and a
+    ''' menu item that are kept equal.
+    ''' </summary>
+    Private Sub ActivacionIconosBarra(ByVal activacion As frmEntradaDatos.enumActivacionIconos)
+        Select Case activacion
+            Case enumActivacionIconos.HayLegalizacionCargada
+                frmMDIPrincipal.NuevoToolStrip.Enabled = True
+                frmMDIPrincipal.SubItemNuevo.Enabled = True
+                frmMDIPrincipal.OpenToolStripButton.Enabled = True
+                frmMDIPrincipal.SubItemAbrir.Enabled = True
+                frmMDIPrincipal.ImportarToolStrip.Enabled = True
+                frmMDIPrincipal.SubItemImportar.Enabled = True
+
+                frmMDIPrincipal.EncriptarOtrosFicherosToolStripMenuItem.Enabled = True
+                frmMDIPrincipal.ConfiguracionToolStripMenuItem.Enabled = True
+
+                ' This branch reads mlform.Modo, so HayLegalizacionCargada must only be requested
+                ' while mlform is set, or it throws a NullReferenceException.
+                Select Case mlform.Modo
+                    ' In Dll mode only the common items above are enabled; the items set by the
+                    ' other modes keep whatever state they had.
+                    Case Legalizacion.enumModo.Dll
+                    Case Legalizacion.enumModo.Normal
+                        frmMDIPrincipal.EspecificarLibrosToolStripButton.Enabled = True
+                        frmMDIPrincipal.EspecificarLibrosToolStripMenuItem.Enabled = True
+                        frmMDIPrincipal.SubItemCerrar.Enabled = True
+                        frmMDIPrincipal.SubItemComprobarReglas.Enabled = True
+                        frmMDIPrincipal.ComprobarReglasToolStrip.Enabled = True
+                        frmMDIPrincipal.SubItemImprimir.Enabled = True
+                        frmMDIPrincipal.ToolStripButtonImprimir.Enabled = True
+                        frmMDIPrincipal.GenerarZipToolStrip.Enabled = True
+                        frmMDIPrincipal.SubItemGenerarZip.Enabled = True
+                        frmMDIPrincipal.EnviarToolStrip.Enabled = True
+                        frmMDIPrincipal.SubItemEnviar.Enabled = True
+                        frmMDIPrincipal.DatosLegalizacionStripMenuItem.Enabled = True
+                        frmMDIPrincipal.VerHuellasDeLosLibrosToolStripMenuItem.Enabled = True
+                        frmMDIPrincipal.EncriptarTodosLosLibrosToolStripMenuItem.Enabled = True
+                        frmMDIPrincipal.MenuPrincipal.Enabled = True
+                        gbxEntidadEmpresario.Enabled = True
+                        gbxPresentante.Enabled = True
+                        cboRegistroMercantil.Enabled = True
+
+                    ' In reception mode the user may specify books and check rules, but cannot
+                    ' print, zip, send, or edit the entity, presenter or registry.
+                    Case Legalizacion.enumModo.Recepcion
+                        frmMDIPrincipal.EspecificarLibrosToolStripButton.Enabled = True
+                        frmMDIPrincipal.EspecificarLibrosToolStripMenuItem.Enabled = True
+                        frmMDIPrincipal.SubItemCerrar.Enabled = True
+                        frmMDIPrincipal.SubItemComprobarReglas.Enabled = True
+                        frmMDIPrincipal.ComprobarReglasToolStrip.Enabled = True
+                        frmMDIPrincipal.SubItemImprimir.Enabled = False
+                        frmMDIPrincipal.ToolStripButtonImprimir.Enabled = False
+                        frmMDIPrincipal.GenerarZipToolStrip.Enabled = False
+                        frmMDIPrincipal.SubItemGenerarZip.Enabled = False
+                        frmMDIPrincipal.EnviarToolStrip.Enabled = False
+                        frmMDIPrincipal.SubItemEnviar.Enabled = False
+                        frmMDIPrincipal.DatosLegalizacionStripMenuItem.Enabled = False
+                        frmMDIPrincipal.VerHuellasDeLosLibrosToolStripMenuItem.Enabled = False
+                        frmMDIPrincipal.EncriptarTodosLosLibrosToolStripMenuItem.Enabled = False
+                        frmMDIPrincipal.MenuPrincipal.Enabled = True
+                        gbxEntidadEmpresario.Enabled = False
+                        gbxPresentante.Enabled = False
+                        cboRegistroMercantil.Enabled = False
+                    ' Read-only and resend modes share the same settings except Send, which only
+                    ' resend allows. Zip is never available in either mode.
+                    Case Legalizacion.enumModo.SoloLectura, enumModo.SoloReenviar
+                        frmMDIPrincipal.EspecificarLibrosToolStripButton.Enabled = True
+                        frmMDIPrincipal.EspecificarLibrosToolStripMenuItem.Enabled = True
+                        frmMDIPrincipal.SubItemCerrar.Enabled = True
+                        frmMDIPrincipal.SubItemComprobarReglas.Enabled = True
+                        frmMDIPrincipal.ComprobarReglasToolStrip.Enabled = True
+                        frmMDIPrincipal.SubItemImprimir.Enabled = True
+                        frmMDIPrincipal.ToolStripButtonImprimir.Enabled = True
+                        frmMDIPrincipal.GenerarZipToolStrip.Enabled = False
+                        frmMDIPrincipal.SubItemGenerarZip.Enabled = False
+                        Select Case mlform.Modo
+                            Case enumModo.SoloLectura
+                                frmMDIPrincipal.EnviarToolStrip.Enabled = False
+                                frmMDIPrincipal.SubItemEnviar.Enabled = False
+                            Case enumModo.SoloReenviar
+                                frmMDIPrincipal.EnviarToolStrip.Enabled = True
+                                frmMDIPrincipal.SubItemEnviar.Enabled = True
+                        End Select
+                        frmMDIPrincipal.DatosLegalizacionStripMenuItem.Enabled = True
+                        frmMDIPrincipal.VerHuellasDeLosLibrosToolStripMenuItem.Enabled = True
+                        frmMDIPrincipal.EncriptarTodosLosLibrosToolStripMenuItem.Enabled = False
+                        frmMDIPrincipal.MenuPrincipal.Enabled = True
+                        gbxEntidadEmpresario.Enabled = False
+                        gbxPresentante.Enabled = False
+                        cboRegistroMercantil.Enabled = False
+                    Case Else
+                End Select
+                Exit Select
+
+            ' With no filing loaded, the data groups are not touched here. New, Open, Import,
+            ' other-file encryption and configuration stay enabled so work can start.
+            Case enumActivacionIconos.NoHayLegalizacionCargada
+                frmMDIPrincipal.EspecificarLibrosToolStripButton.Enabled = False
+                frmMDIPrincipal.EspecificarLibrosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.SubItemCerrar.Enabled = False
+                frmMDIPrincipal.SubItemComprobarReglas.Enabled = False
+                frmMDIPrincipal.ComprobarReglasToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemImprimir.Enabled = False
+                frmMDIPrincipal.ToolStripButtonImprimir.Enabled = False
+                frmMDIPrincipal.GenerarZipToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemGenerarZip.Enabled = False
+                frmMDIPrincipal.EnviarToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemEnviar.Enabled = False
+                frmMDIPrincipal.DatosLegalizacionStripMenuItem.Enabled = False
+                frmMDIPrincipal.VerHuellasDeLosLibrosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.EncriptarTodosLosLibrosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.NuevoToolStrip.Enabled = True
+                frmMDIPrincipal.SubItemNuevo.Enabled = True
+                frmMDIPrincipal.OpenToolStripButton.Enabled = True
+                frmMDIPrincipal.SubItemAbrir.Enabled = True
+                frmMDIPrincipal.ImportarToolStrip.Enabled = True
+                frmMDIPrincipal.SubItemImportar.Enabled = True
+
+                frmMDIPrincipal.EncriptarOtrosFicherosToolStripMenuItem.Enabled = True
+                frmMDIPrincipal.ConfiguracionToolStripMenuItem.Enabled = True
+                frmMDIPrincipal.MenuPrincipal.Enabled = True
+
+            ' Disables every action and the main menu, including the data groups. Nothing comes
+            ' back until this method is called again with another state.
+            Case enumActivacionIconos.DesactivarTodo
+                frmMDIPrincipal.EspecificarLibrosToolStripButton.Enabled = False
+                frmMDIPrincipal.EspecificarLibrosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.SubItemCerrar.Enabled = False
+                frmMDIPrincipal.SubItemComprobarReglas.Enabled = False
+                frmMDIPrincipal.ComprobarReglasToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemImprimir.Enabled = False
+                frmMDIPrincipal.ToolStripButtonImprimir.Enabled = False
+                frmMDIPrincipal.GenerarZipToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemGenerarZip.Enabled = False
+                frmMDIPrincipal.EnviarToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemEnviar.Enabled = False
+                frmMDIPrincipal.DatosLegalizacionStripMenuItem.Enabled = False
+                frmMDIPrincipal.VerHuellasDeLosLibrosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.EncriptarTodosLosLibrosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.NuevoToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemNuevo.Enabled = False
+                frmMDIPrincipal.OpenToolStripButton.Enabled = False
+                frmMDIPrincipal.SubItemAbrir.Enabled = False
+                frmMDIPrincipal.ImportarToolStrip.Enabled = False
+                frmMDIPrincipal.SubItemImportar.Enabled = False
+                frmMDIPrincipal.EncriptarOtrosFicherosToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.ConfiguracionToolStripMenuItem.Enabled = False
+                frmMDIPrincipal.MenuPrincipal.Enabled = False
+                gbxEntidadEmpresario.Enabled = False
+                gbxPresentante.Enabled = False
+                cboRegistroMercantil.Enabled = False
+        End Select
+    End Sub
+End Class
