@@ -3,6 +3,14 @@ Imports System.Xml
 Namespace Util
 
     ''' <summary>
+    ''' Result of the XmlTexto reads and writes, assigned to their Boolean results.
+    ''' </summary>
+    Friend Enum eAciertoFallo
+        Fallo = 0
+        Acierto = -1
+    End Enum
+
+    ''' <summary>
     ''' Builds XML as plain text in Contenido and reads nodes out of XML text with string searches,
     ''' not a parser. Positions are 1-based, as InStr and Mid use them.
     ''' </summary>
@@ -259,7 +267,7 @@ Namespace Util
             If Not Formato.ValorNulo(VALOR) Then LeeAtributos = eAciertoFallo.Acierto
         End Function
 
-        Public Sub EscribeAtributo(ByVal NombreAtributo As String, ByVal ValorAtributo As String, ByVal CerrarNombreNodo As Boolean)
+        Public Sub EscribeAtributo(ByVal NombreAtributo As String, ByVal ValorAtributo As String, Optional ByVal CerrarNombreNodo As Boolean = True)
             ' Name and value are trimmed and written without escaping, so the value must not
             ' contain double quotes.
             _Cad = _Cad & " " & NombreAtributo.Trim & "=""" & ValorAtributo.Trim & """"
@@ -268,7 +276,7 @@ Namespace Util
             End If
         End Sub
 
-        Public Sub EscribeTexto(ByVal VALOR As String, ByVal EsContenidoSimple As Boolean)
+        Public Sub EscribeTexto(ByVal VALOR As String, Optional ByVal EsContenidoSimple As Boolean = True)
             ' Simple content is escaped and stripped of control characters. Otherwise VALOR is
             ' appended as raw markup.
             If EsContenidoSimple Then
@@ -286,12 +294,12 @@ Namespace Util
             EscribeTexto("</" & NombreNodo & ">", False)
         End Sub
 
-        Public Sub EscribeInicioNodo(ByVal NombreNodo As String, ByVal CerrarNombreNodo As Boolean)
+        Public Sub EscribeInicioNodo(ByVal NombreNodo As String, Optional ByVal CerrarNombreNodo As Boolean = True)
             _Cad = _Cad & "<" & NombreNodo
             If CerrarNombreNodo Then _Cad = _Cad & ">"
         End Sub
 
-        Public Sub EscribeNodo(ByVal NombreNodo As String, ByVal ValorNodo As String, ByVal EsContenidoSimple As Boolean)
+        Public Sub EscribeNodo(ByVal NombreNodo As String, ByVal ValorNodo As String, Optional ByVal EsContenidoSimple As Boolean = True)
             EscribeInicioNodo(NombreNodo, True)
             EscribeTexto(ValorNodo, EsContenidoSimple)
             EscribeFinNodo(NombreNodo)
@@ -328,7 +336,7 @@ Namespace Util
             End Try
         End Function
 
-        Public Function GuardarEnFichero(ByVal PathFichero As String, ByVal NombreCodificacion As String) As Boolean
+        Public Function GuardarEnFichero(ByVal PathFichero As String, Optional ByVal NombreCodificacion As String = "UTF-8") As Boolean
             Dim Sal As IO.Stream = Nothing
             Dim Escritura As IO.StreamWriter = Nothing
 
