@@ -467,7 +467,7 @@ Public Class FirmaEnvio
         If Not Util.Ficheros.FicheroBorra(Tramite.PathFicheroDPR) Then
             Try
                 ' If deletion fails, the file is truncated to zero bytes. Errors are swallowed so
-                ' the Finally in g can still build the response.
+                ' the Finally in FirmaEnvio can still build the response.
                 Using fs As New FileStream(Tramite.PathFicheroDPR, FileMode.Create, FileAccess.Write)
                 End Using
             Catch ex As Exception
@@ -530,7 +530,7 @@ Public Class FirmaEnvio
 #Region " Funciones Publicas "
 
 
-    Public Function g(CodigoAplicacion As String,
+    Public Function FirmaEnvio(CodigoAplicacion As String,
                       VersionAplicacion As String,
                       TipoSolicitud As String,
                       PathFicheroeDoc As String,
@@ -668,7 +668,7 @@ Public Class FirmaEnvio
 
         If Not Inicializa(caderror) Then
             Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorNoContemplado, caderror)
-            ' g is not reached on this path, so the response XML is built here.
+            ' FirmaEnvio is not reached on this path, so the response XML is built here.
             XmlRespuesta = GenerarXmlRespuesta(False, False)
             Return False
         End If
@@ -684,7 +684,7 @@ Public Class FirmaEnvio
             Configuracion.EnDesarrollo = True
         End If
 
-        Return g(CodigoAplicacion,
+        Return FirmaEnvio(CodigoAplicacion,
                  VersionAplicacion,
                  TipoSolicitud,
                  PathFicheroeDoc,
@@ -692,6 +692,21 @@ Public Class FirmaEnvio
                  CodigoRespuesta,
                  XmlRespuesta)
 
+    End Function
+
+    ''' <summary>
+    ''' Vuelve a enviar el ZIP ya firmado de un envío anterior que falló después de salir entero,
+    ''' con el mismo Id_Tramite y los datos del presentante guardados entonces.
+    ''' </summary>
+    Public Function Reenvio(CodigoAplicacion As String,
+                            PathFicheroEnviado As String,
+                            CodAccesoNif As String,
+                            PresentanteNombreConfirmado As String,
+                            PresentanteApellidosConfirmados As String,
+                            PresentanteCorreoElectronicoConfirmado As String,
+                            ByRef CodigoRespuesta As eCodigoRespuesta,
+                            ByRef XmlRespuesta As String) As Boolean
+        Throw New NotImplementedException()
     End Function
 
 #End Region

@@ -603,6 +603,31 @@ Namespace Util
 
         End Function
 
+        ''' <summary>
+        ''' Like HayAccesoExclusivo, but only asks to read: other readers may keep the file open.
+        ''' Attempts repeat until MiliSegundosEspera has passed.
+        ''' </summary>
+        Public Shared Function FicheroHayAccesoLectura(ByVal rutaFichero As String, ByVal MiliSegundosEspera As Integer) As Boolean
+            Try
+                Dim inicio As Date = Date.Now
+
+                If Not FicheroExiste(rutaFichero) = ExistFicheroEnum.Existe Then Return False
+
+                While True
+                    Try
+                        Using fs As FileStream = File.Open(rutaFichero, FileMode.Open, FileAccess.Read, FileShare.Read)
+                        End Using
+                        Return True
+                    Catch ex As Exception
+                        If Date.Now.Subtract(inicio).TotalMilliseconds > MiliSegundosEspera Then Return False
+                    End Try
+                End While
+            Catch ex As Exception
+                Return False
+            End Try
+            Return False
+        End Function
+
 
         ''' <summary>
         ''' Tests that the folder can be written to by creating and deleting a temporary file in it.
