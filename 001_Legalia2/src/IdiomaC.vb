@@ -449,7 +449,7 @@ Friend Class IdiomaC
         Return resultado
     End Function
 
-    Public Function MostrarMensaje(ByVal queMensaje As enumMensajes, ByVal mbi As Windows.Forms.MessageBoxIcon, ByVal mbb As Windows.Forms.MessageBoxButtons, Optional ByVal arg0 As Object = Nothing, Optional ByVal arg1 As Object = Nothing, Optional ByVal arg2 As Object = Nothing) As System.Windows.Forms.DialogResult
+    Public Function MostrarMensaje(ByVal queMensaje As enumMensajes, ByVal mbi As Windows.Forms.MessageBoxIcon, Optional ByVal mbb As Windows.Forms.MessageBoxButtons = Windows.Forms.MessageBoxButtons.OK, Optional ByVal arg0 As Object = Nothing, Optional ByVal arg1 As Object = Nothing, Optional ByVal arg2 As Object = Nothing) As System.Windows.Forms.DialogResult
         Try
 
             Dim cadenamensaje As String = String.Empty

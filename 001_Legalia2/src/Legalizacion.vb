@@ -1232,7 +1232,7 @@ Friend Class Legalizacion
 
             ' DESC.TXT is left read-only after each save, so the flag has to be cleared before the
             ' file can be overwritten.
-            If Util.Ficheros.FicheroExiste(PathFicheroDesc) = Util.Ficheros.enumFicheroEstado.Existe Then
+            If Util.Ficheros.FicheroExiste(PathFicheroDesc) = Util.Ficheros.ExistFicheroEnum.Existe Then
                 If Not Util.Ficheros.FicheroSoloLectura(PathFicheroDesc, False) Then
                     Exit Function
                 End If

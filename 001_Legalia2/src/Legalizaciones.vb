@@ -34,8 +34,8 @@ Friend Class Legalizaciones
 
                     If IncluirNoEnviados = False Then
                         Select Case pLegalizacionTmp.Datos.EstadoeEnvio
-                            ' These three states count as not sent.
-                            Case cDatos.eEstadoEnvio.Ninguna, cDatos.eEstadoEnvio.Creada, cDatos.eEstadoEnvio.Editada
+                            ' This state counts as not sent.
+                            Case cDatos.eEstadoEnvio.SinEnviar
                                 pCargarLegalizacion = False
                             Case Else
                                 'No se hace nada

@@ -23,6 +23,7 @@ Public Class MaestroAlgoritmoEncriptacion
 
 #Region "ENUMERADOS"
   Public Enum eAlgoritmoEncriptacion
+    No_ha_podido_identificarse_ninguno = 0
     Aes128 = 1
     Aes192 = 2
     Aes256 = 3

@@ -8,6 +8,13 @@ Imports System.Security.Cryptography
 Public Class MaestroModoEncriptacion
   Private Const kModoPorDefecto As CipherMode = CipherMode.ECB
 
+  ''' <summary>
+  ''' Codigo is a CipherMode; 0, which no CipherMode uses, means none was found.
+  ''' </summary>
+  Public Enum eModoEncriptacion
+    No_ha_podido_identificarse_ninguno = 0
+  End Enum
+
   Private _codigo As CipherMode
   Private _descripcion As String
   Private _UsaVectorDeInicializacion As Boolean

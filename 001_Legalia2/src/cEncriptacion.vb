@@ -192,7 +192,7 @@ Friend Class cEncriptacion
 
             'Se crea el CryptoStream según el algoritmo; después todos comparten el mismo bucle
             Select Case _Algoritmo.Codigo
-                Case MaestroAlgoritmoEncriptacion.eAlgoritmoEncriptacion.Aes,
+                Case MaestroAlgoritmoEncriptacion.eAlgoritmoEncriptacion.Aes128,
                      MaestroAlgoritmoEncriptacion.eAlgoritmoEncriptacion.Aes192,
                      MaestroAlgoritmoEncriptacion.eAlgoritmoEncriptacion.Aes256
 

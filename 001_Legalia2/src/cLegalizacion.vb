@@ -797,10 +797,10 @@ Friend Class cLibro
             Dim Resultado As Boolean
             Dim Indice As Integer
             ' These flags belong to the book type, not to the book. They are read from the
-            ' kLegalizacion.TipoLibros entry matching the current TipoLibro, so they follow
+            ' kLegalizacion.Tiposlibros entry matching the current TipoLibro, so they follow
             ' whatever TipoLibro holds when read.
             Indice = kLegalizacion.DameIndiceDeTipoLibro(_TipoLibro)
-            Resultado = kLegalizacion.TipoLibros.Item(Indice).ComprobarSolapamientoFechasAperturaYCierre
+            Resultado = kLegalizacion.Tiposlibros.Item(Indice).ComprobarSolapamientoFechasAperturaYCierre
             Return Resultado
         End Get
     End Property
@@ -810,7 +810,7 @@ Friend Class cLibro
             Dim Resultado As Boolean
             Dim Indice As Integer
             Indice = kLegalizacion.DameIndiceDeTipoLibro(_TipoLibro)
-            Resultado = kLegalizacion.TipoLibros.Item(Indice).ComprobarFechaApertura
+            Resultado = kLegalizacion.Tiposlibros.Item(Indice).ComprobarFechaApertura
             Return Resultado
         End Get
     End Property
@@ -882,11 +882,11 @@ Friend Class cLibro
         If IPrefijo <> -1 Then
             NombreSinNumero = NombreFichero.Substring(0, IPrefijo)
             ' recorremos los diferentes tipos buscando el nombre
-            For i = 0 To kLegalizacion.TipoLibros.Count - 1
+            For i = 0 To kLegalizacion.Tiposlibros.Count - 1
                 ' The whole text before the underscore must match, and the first matching type
                 ' wins.
-                If kLegalizacion.TipoLibros.Item(i).NombreFichero = NombreSinNumero Then
-                    Resultado = kLegalizacion.TipoLibros.Item(i).Codigo
+                If kLegalizacion.Tiposlibros.Item(i).NombreFichero = NombreSinNumero Then
+                    Resultado = kLegalizacion.Tiposlibros.Item(i).Codigo
                     Exit For
                 End If
             Next

@@ -50,6 +50,18 @@ Partial Public Class frmEntradaDatos
         End Try
     End Sub
 
+    Public Enum enumTipoOperacion
+        Imprimir = 1
+        Enviar = 2
+        GenerarZip = 3
+        GenerarHuellas = 4
+        EncriptarTodo = 5
+    End Enum
+
+    Public Sub Operacion(ByVal QueOperacion As enumTipoOperacion)
+        Throw New NotImplementedException()
+    End Sub
+
     Public Function Cerrar() As Boolean
         Dim ret As Boolean = True
         Try
@@ -97,6 +109,10 @@ Partial Public Class frmEntradaDatos
         End Try
         Return ret
     End Function
+
+    Public Sub AbrirRecepcion(ByVal Directorio As String, ByVal Identificador As String)
+        Throw New NotImplementedException()
+    End Sub
 
     Public Sub EstablecerTitulo()
         Try

@@ -27,6 +27,15 @@ Partial Public Class frmEntradaDatos
 
     Private CodigoSeleccionado As Integer
 
+    ''' <summary>
+    ''' Which menu and toolbar items ActivacionIconosBarra enables.
+    ''' </summary>
+    Public Enum enumActivacionIconos
+        HayLegalizacionCargada = 1
+        NoHayLegalizacionCargada = 2
+        DesactivarTodo = 3
+    End Enum
+
     Private _PendienteGuardar As Boolean
     ''' <summary>
     ''' Because this is Public, other forms can set it. It starts as String.Empty, so a reader never
@@ -65,6 +74,34 @@ Partial Public Class frmEntradaDatos
     ''' This attribute makes the debugger step over this method instead of stopping inside it.
     ''' </summary>
     <System.Diagnostics.DebuggerNonUserCode()> _
+    Public Sub Abrir(ByVal PathDatos As String)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Function CancelarPendienteGuardar() As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function CancelaGuardar() As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Private Sub evValidarAlValidar(ByVal sender As Object, ByVal e As EventArgs)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ValidarTodosLosControles(ByVal cContenedor As Control, ByVal MostrarMensaje As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub VerificarRegistroYProvincia(ByVal MostrarMensaje As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Sub Validar()
+        Throw New NotImplementedException()
+    End Sub
+
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
             ' Disposing is False when the runtime finalizer calls this, and managed components

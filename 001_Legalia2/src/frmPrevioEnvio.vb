@@ -204,7 +204,7 @@ Public Class frmPrevioEnvio
 
             ' The limit is checked before the dialog opens. The exception is caught below and
             ' shown as a message, so nothing is added.
-            If mlform.Adjuntos.NumeroFicheros >= Configuracion.AdjuntosMaximos Then Throw New Exception(Idioma.ObtenerMensaje(IdiomaC.enumMensajes.AdjuntosSuperados, Configuracion.AdjuntosMaximos.ToString))
+            If mlform.Adjuntos.NumeroFicheros >= Configuracion.AdjuntosMaximos Then Throw New Exception(Idioma.ObtenerMensaje(IdiomaC.enumMensajes.NumeroMaximoAdjuntosSuperado, Configuracion.AdjuntosMaximos.ToString))
 
             With openDialog
                 .Reset()

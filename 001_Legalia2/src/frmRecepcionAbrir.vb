@@ -172,7 +172,7 @@ Public Class frmRecepcionAbrir
             Dim Fichero As String = Me.txtFichero.Text
             'COMPRUEBA EXISTENCIA FICHEROS Y CONTENIDO NECESARIO
             'FICHERO EXISTE
-            If FicheroExiste(Fichero) <> enumResultadoFichero.Existe Then
+            If FicheroExiste(Fichero) <> ExistFicheroEnum.Existe Then
                 MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroInexistente, MessageBoxIcon.Error, MessageBoxButtons.OK, Fichero, Nothing, Nothing)
                 Exit Function
             End If

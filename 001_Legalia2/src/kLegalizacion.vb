@@ -44,6 +44,7 @@ Friend Class kLegalizacion
     ''' encryption modes, not document formats.
     ''' </summary>
     Public Enum enumExtensionFichero
+        ERR = 0
         XLS = 1
         XLSX = 2
         DOC = 3

@@ -1,0 +1,7 @@
+Public Class frmConfiguracion
+    Inherits frmBase
+
+    Public Sub New()
+        Throw New NotImplementedException()
+    End Sub
+End Class
