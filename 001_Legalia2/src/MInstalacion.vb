@@ -126,7 +126,7 @@ Module MInstalacion
     Dim Release As Integer = 0
 
     CadUltimaVersion = ""
-    Using ndpKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, "").OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full\")
+    Using ndpKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full\")
       If ndpKey IsNot Nothing AndAlso ndpKey.GetValue("Release") IsNot Nothing Then
         Release = CInt(ndpKey.GetValue("Release"))
       End If
