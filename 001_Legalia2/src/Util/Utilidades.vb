@@ -78,6 +78,20 @@ Namespace Util
             End If
         End Sub
 
+        ''' <summary>
+        ''' Opens a document, folder or URL with the program the system associates with it, or starts a
+        ''' program with its arguments. Outside Windows, where Mono cannot open a document by itself,
+        ''' documents, folders and URLs are handed to xdg-open (the URL as it is, a path with "/").
+        ''' </summary>
+        Public Shared Function AbrirDocumento(ByVal Fichero As String, Optional ByVal Argumentos As String = "") As Process
+            If Environment.OSVersion.Platform = PlatformID.Win32NT OrElse
+                Fichero.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then
+                Return Process.Start(Fichero, Argumentos)
+            End If
+            If Not Fichero.Contains("://") Then Fichero = Fichero.Replace("\", "/")
+            Return Process.Start("xdg-open", """" & Fichero & """")
+        End Function
+
         Public Shared Sub CursorEspera(ByVal f As Form, ByVal EnEspera As Boolean)
             If EnEspera Then
                 f.Cursor = Windows.Forms.Cursors.WaitCursor
