@@ -1,0 +1,36 @@
+#!/bin/bash
+# Test certificates for the registry service stand-in (RegistryServer) and for RalvaRia's client:
+# a CA, a server certificate for localhost/127.0.0.1 and a client certificate "RALVARIA PRUEBA",
+# written to the folder given (default: cert/ beside this script) and installed in Mono's stores of
+# the current user: the CA as trusted (cert-sync --user) and the client key in "My"
+# (certmgr -add, then -importKey). The PFX files use legacy PBE, the only kind Mono reads.
+set -e
+dir="${1:-$(cd "$(dirname "$0")" && pwd)/cert}"
+clave=ralvaria
+mkdir -p "$dir"
+cd "$dir"
+if [ ! -f cliente.pfx ]; then
+    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=RalvaRia Prueba CA" \
+        -addext "basicConstraints=critical,CA:TRUE" -addext "keyUsage=critical,keyCertSign,cRLSign" \
+        -keyout ca.key -out ca.pem 2> /dev/null
+    for n in servidor cliente; do
+        if [ $n = servidor ]; then
+            cn=localhost; ext="subjectAltName=DNS:localhost,IP:127.0.0.1
+extendedKeyUsage=serverAuth"
+        else
+            cn="RALVARIA PRUEBA"; ext="keyUsage=digitalSignature,nonRepudiation,keyEncipherment
+extendedKeyUsage=clientAuth,emailProtection"
+        fi
+        openssl req -newkey rsa:2048 -nodes -subj "/CN=$cn" -keyout $n.key -out $n.csr 2> /dev/null
+        openssl x509 -req -in $n.csr -CA ca.pem -CAkey ca.key -CAcreateserial -days 3650 \
+            -extfile <(echo "$ext") -out $n.pem 2> /dev/null
+        openssl x509 -in $n.pem -outform DER -out $n.cer
+        openssl pkcs12 -export -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1 \
+            -passout pass:$clave -inkey $n.key -in $n.pem -certfile ca.pem -out $n.pfx
+    done
+fi
+cert-sync --quiet --user ca.pem
+if ! certmgr -list -c My | grep "CN=RALVARIA PRUEBA" > /dev/null; then
+    certmgr -add -c My cliente.cer > /dev/null
+    certmgr -importKey -c -p $clave My cliente.pfx > /dev/null
+fi
