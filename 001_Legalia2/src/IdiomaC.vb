@@ -267,6 +267,16 @@ Friend Class IdiomaC
         Return listanodos.Item(0).ChildNodes.Item(0).InnerText
 
     End Function
+    ''' <summary>
+    ''' Codes of every language in /Recursos/Idiomas, in file order (the settings form lists them).
+    ''' </summary>
+    Public Function ObtenerListaIdiomas() As List(Of String)
+        Dim lista As New List(Of String)
+        For Each nodo As Xml.XmlNode In _xml_Document.SelectNodes("/Recursos/Idiomas/Idioma/Codigo")
+            lista.Add(nodo.InnerText)
+        Next
+        Return lista
+    End Function
     Private Function ObtenerValor(ByVal CodigoIdioma As String, ByVal Tipo As String, ByVal Nombre As String, ByVal Elemento As String, ByVal NombreControl As String, ByVal NombreSubControl As String) As String
         Dim strValor As String = String.Empty
         Try
