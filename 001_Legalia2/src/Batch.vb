@@ -171,8 +171,8 @@ Friend Class Batch
             ' Fin is set before saving so it appears in the written log.
             CreaAtributoNodoXml(nXmlResumen, nodoProceso, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
             Try
-                'si debe salvar
-                If CBool(par.Opcion) = True And par.Opcion <> enumOpcionBatchParam.ob Then
+                'si debe salvar (oa only when refused for r=1)
+                If (CBool(par.Opcion) = True Or par.Raiz = True) And par.Opcion <> enumOpcionBatchParam.ob Then
                     ' If the log cannot be opened, a new file with a LegaliaLog root is created
                     ' and opened, matching the root used in the summary.
                     If Not nManejoXml.AbrirArchivoXML(nXmlLog, par.Log) Then

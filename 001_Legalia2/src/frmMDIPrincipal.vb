@@ -39,6 +39,13 @@ Public Class frmMDIPrincipal
             ' Cleared after use so the path is opened only once, even if Load runs again.
             BatchAbrirDir = String.Empty
         End If
+
+        ' Opens the form named by the batch option ob (BatchAbrirForm), once.
+        If BatchAbrirForm = "frmProcesosBatch" Then
+            BatchAbrirForm = String.Empty
+            Dim frm As New frmProcesosBatch With {.MdiParent = Me}
+            frm.Show()
+        End If
     End Sub
     ''' <summary>
     ''' The application is about to close. If the open submission refuses to close, the exit is
