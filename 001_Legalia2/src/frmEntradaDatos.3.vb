@@ -58,8 +58,155 @@ Partial Public Class frmEntradaDatos
         EncriptarTodo = 5
     End Enum
 
+    ''' <summary>
+    ''' Runs one of the request's operations from the menu or the toolbar. In Normal mode the data
+    ''' are saved first (Guardar asks about pending changes); the other modes work on the data as
+    ''' loaded, since they cannot be saved.
+    ''' </summary>
     Public Sub Operacion(ByVal QueOperacion As enumTipoOperacion)
-        Throw New NotImplementedException()
+        Try
+            If mlform Is Nothing Then Exit Sub
+            If mlform.Modo = enumModo.Normal Then
+                If Not Guardar(True) Then Exit Sub
+            End If
+            Select Case QueOperacion
+                Case enumTipoOperacion.GenerarHuellas
+                    OperacionGenerarHuellas()
+                Case enumTipoOperacion.GenerarZip
+                    OperacionGenerarZip()
+                Case enumTipoOperacion.Imprimir
+                    OperacionImprimir()
+                Case enumTipoOperacion.Enviar
+                    OperacionEnviar()
+                Case enumTipoOperacion.EncriptarTodo
+                    OperacionEncriptarTodo()
+            End Select
+        Catch ex As Exception
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Normal mode computes and saves the fingerprints again; the read-only modes show the ones
+    ''' stored in DATOS.TXT, which are those that were sent.
+    ''' </summary>
+    Private Sub OperacionGenerarHuellas()
+        If mlform.Modo = enumModo.Normal Then
+            If Not mlform.GenerarHuellas() Then
+                Idioma.MostrarMensaje(IdiomaC.enumMensajes.NoSeHaPodidoGenerarLasHuellas, MessageBoxIcon.Error)
+                Exit Sub
+            End If
+        End If
+        Dim fhuellas As New frmVerHuellas
+        fhuellas.WindowState = FormWindowState.Normal
+        fhuellas.StartPosition = FormStartPosition.CenterScreen
+        fhuellas.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' A request that does not validate shows its rules instead of a ZIP. A sent ZIP is never
+    ''' replaced, and an existing one only when the user accepts.
+    ''' </summary>
+    Private Sub OperacionGenerarZip()
+        If mlform.Valida() = kLegalizacion.enumResultadoValidacion.NoValida Then
+            Validar()
+            Exit Sub
+        End If
+        If Not Util.Formato.ValorNulo(mlform.Datos.Enviado) Then
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroZipYaEnviado, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        If Not Util.Formato.ValorNulo(mlform.Datos.NombreZip) AndAlso System.IO.File.Exists(mlform.PathFicheroZip) Then
+            If Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroZipYaGenerado, MessageBoxIcon.Question, MessageBoxButtons.OKCancel) <> DialogResult.OK Then Exit Sub
+        End If
+
+        ' frmNombreZip proposes NombreZipPorDefecto and refuses a name holding ".ZIP".
+        Dim fnombre As New frmNombreZip
+        fnombre.StartPosition = FormStartPosition.CenterScreen
+        fnombre.ShowDialog()
+        If Not RetornoFormulario Then Exit Sub
+
+        ' The model shows its own errors.
+        If mlform.GenerarZip(fnombre.txtNombreZip.Text & ".ZIP") <> Legalizacion.enumResultadoZip.Correcto Then Exit Sub
+
+        ' A limit of 0 or less disables the warning.
+        If Configuracion.BytesAvisoZip > 0 AndAlso New System.IO.FileInfo(mlform.PathFicheroZip).Length > Configuracion.BytesAvisoZip Then
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.BytesAvisoZip, MessageBoxIcon.Exclamation)
+        End If
+        Dim fzip As New frmZipGenerado
+        fzip.StartPosition = FormStartPosition.CenterScreen
+        fzip.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Writes Instancia.Pdf and opens it. A request that does not validate shows its rules instead.
+    ''' </summary>
+    Private Sub OperacionImprimir()
+        If mlform.Valida() = kLegalizacion.enumResultadoValidacion.NoValida Then
+            Validar()
+            Exit Sub
+        End If
+        If Not mlform.GeneraInstancia() Then Exit Sub
+        Util.Utilidades.AbrirDocumento(mlform.PathFicheroInstancia)
+    End Sub
+
+    ''' <summary>
+    ''' frmPrevioEnvio collects the channel and the entry data. The direct channel hands the eDoc to
+    ''' RalvaRia (a resend in SoloReenviar mode), the portal one opens the browser. When the send
+    ''' state changes the request is opened again, so that its mode follows the new state.
+    ''' </summary>
+    Private Sub OperacionEnviar()
+        If mlform.Modo = enumModo.Normal AndAlso mlform.Valida() = kLegalizacion.enumResultadoValidacion.NoValida Then
+            Validar()
+            Exit Sub
+        End If
+        Dim fprevio As New frmPrevioEnvio
+        fprevio.StartPosition = FormStartPosition.CenterScreen
+        fprevio.ShowDialog()
+        If Not RetornoFormulario Then Exit Sub
+
+        Dim estadoAnterior As cDatos.eEstadoEnvio = mlform.Datos.EstadoeEnvio
+        Dim enviado As Boolean
+        If RetornoFormaDeEnvioDirecto Then
+            Dim unEDoc As New ceDoc
+            enviado = unEDoc.EnviarPorServicio(mlform.Modo = enumModo.SoloReenviar)
+            If enviado Then Idioma.MostrarMensaje(IdiomaC.enumMensajes.EnvioServicioCorrecto, MessageBoxIcon.Information)
+        Else
+            enviado = mlform.EnviarZipPorPortal()
+        End If
+        If enviado OrElse mlform.Datos.EstadoeEnvio <> estadoAnterior Then ReabrirLegalizacion()
+    End Sub
+
+    ''' <summary>
+    ''' frmEncriptacion only collects the algorithm and the password. The model encrypts and renames
+    ''' every plain book file, and frmEncriptacionResultado lists the new names.
+    ''' </summary>
+    Private Sub OperacionEncriptarTodo()
+        Dim fencriptacion As New frmEncriptacion(frmEncriptacion.eModoApertura.EncriptarTodosLosLibros)
+        fencriptacion.WindowState = FormWindowState.Normal
+        fencriptacion.StartPosition = FormStartPosition.CenterScreen
+        fencriptacion.ShowDialog()
+        If Not RetornoFormulario Then Exit Sub
+
+        Dim nombres As String = String.Empty
+        If Not mlform.EncriptarTodosLosLibros(nombres) Then Exit Sub
+        Dim fresultado As New frmEncriptacionResultado(frmEncriptacionResultado.eModoApertura.EncriptadosTodosLibros, Encriptacion.ObtenerResultadoEncriptacion, nombres)
+        fresultado.WindowState = FormWindowState.Normal
+        fresultado.StartPosition = FormStartPosition.CenterScreen
+        fresultado.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Closes this form and opens the same request in a new one, as a rename does.
+    ''' </summary>
+    Private Sub ReabrirLegalizacion()
+        Dim pathLegalizacion As String = mlform.PathDatos
+        If Not CerrarForzando() Then Exit Sub
+        Dim f As frmEntradaDatos = Instancia.ObtenerNuevaInstanciaForm()
+        f.MdiParent = frmMDIPrincipal
+        f.WindowState = FormWindowState.Maximized
+        f.Show()
+        f.Abrir(pathLegalizacion)
     End Sub
 
     Public Function Cerrar() As Boolean

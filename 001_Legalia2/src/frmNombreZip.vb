@@ -2,6 +2,8 @@ Public Class frmNombreZip
 
 
     Private Sub frmNombreZip_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Only Aceptar with a valid name sets it, so the caller knows the dialog was accepted.
+        RetornoFormulario = False
         AjustaTamanio()
         InicializarHandlers()
         Idioma.CargarIdiomaControles(Me)
@@ -61,7 +63,10 @@ Public Class frmNombreZip
 
     Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
         ' The dialog stays open on a failed check so the name can be corrected.
-        If Comprueba() = True Then Me.Close()
+        If Comprueba() = True Then
+            RetornoFormulario = True
+            Me.Close()
+        End If
 
     End Sub
 
