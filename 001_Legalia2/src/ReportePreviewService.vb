@@ -174,7 +174,7 @@ nosigas:
 
     ''' <summary>
     ''' Builds the diagnostic PDF in the auxiliary folder and opens it. On any exception,
-    ''' including one from Process.Start, the message is shown and the file is deleted, so no
+    ''' including one from opening it, the message is shown and the file is deleted, so no
     ''' Diagnostico.pdf is left behind.
     ''' </summary>
     Public Sub CargarReporteDiagnostico()
@@ -276,7 +276,7 @@ nosigas:
             fs = New System.IO.FileStream(strPathFichero, IO.FileMode.Create)
             fs.Write(bytes, 0, bytes.Length)
             fs.Close()
-            System.Diagnostics.Process.Start(strPathFichero)
+            Util.Utilidades.AbrirDocumento(strPathFichero)
 
         Catch ex As Exception
             Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message)

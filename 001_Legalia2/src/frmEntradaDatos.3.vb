@@ -110,8 +110,26 @@ Partial Public Class frmEntradaDatos
         Return ret
     End Function
 
+    ''' <summary>
+    ''' Opens a received request (the folder frmRecepcionAbrir unpacked or chose) in Recepcion
+    ''' mode, whose Carga computes every file's fingerprint. The data is shown but not editable,
+    ''' and nothing is saved in this mode.
+    ''' </summary>
     Public Sub AbrirRecepcion(ByVal Directorio As String, ByVal Identificador As String)
-        Throw New NotImplementedException()
+        Try
+            mlform = New Legalizacion(True, Legalizacion.enumModo.Recepcion)
+            ' frmRecepcionAbrir accepts a folder that at least passes the structure check, so a
+            ' failed load (its errors already shown) still opens for the diagnosis.
+            mlform.Carga(Directorio)
+            ' Carga starts from a new cDatos, so the identifier is kept after it.
+            mlform.Datos.IdentificadorEntrada = Identificador
+
+            EstablecerTitulo()
+            ActivacionIconosBarra(enumActivacionIconos.HayLegalizacionCargada)
+            PendienteGuardar = False
+        Catch ex As Exception
+            Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+        End Try
     End Sub
 
     Public Sub EstablecerTitulo()
