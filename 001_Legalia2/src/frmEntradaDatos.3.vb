@@ -123,10 +123,9 @@ Partial Public Class frmEntradaDatos
             mlform.Carga(Directorio)
             ' Carga starts from a new cDatos, so the identifier is kept after it.
             mlform.Datos.IdentificadorEntrada = Identificador
+            Me.Text = Me.Text & " - " & Identificador
 
-            EstablecerTitulo()
-            ActivacionIconosBarra(enumActivacionIconos.HayLegalizacionCargada)
-            PendienteGuardar = False
+            MostrarDatosLegalizacion()
         Catch ex As Exception
             Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
         End Try

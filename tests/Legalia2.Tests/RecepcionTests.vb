@@ -52,7 +52,11 @@ Public Class RecepcionTests
     Public Sub RecepcionDeUnZipCalculaLasHuellasQueGuardaSuDatosTxt()
         RecepcionaZip(GeneraZipSolicitud("RECEPCION"), "ENTRADA-2024-0001")
         Try
-            Assert.That(Instancia.ObtenerInstanciaForm(), Iz.Not.Null)
+            Dim entrada As frmEntradaDatos = Instancia.ObtenerInstanciaForm()
+            Assert.That(entrada.Text, Does.EndWith(" - ENTRADA-2024-0001"))
+            ' Shown, but read-only.
+            Assert.That(entrada.txtCifNif.Text, Iz.EqualTo("B12345674"))
+            Assert.That(entrada.gbxEntidadEmpresario.Enabled, Iz.False)
             Assert.That(mlform.Modo, Iz.EqualTo(Legalizacion.enumModo.Recepcion))
             Assert.That(mlform.PathDatos, Iz.EqualTo(MGeneral.Configuracion.PathAuxiliar))
             Assert.That(mlform.Datos.IdentificadorEntrada, Iz.EqualTo("ENTRADA-2024-0001"))
@@ -61,7 +65,7 @@ Public Class RecepcionTests
                 Assert.That(fichero.Huella.Length, Iz.EqualTo(44))
                 Assert.That(fichero.HuellaCalculada, Iz.EqualTo(fichero.Huella))
             Next
-            Dim principal = CType(Instancia.ObtenerInstanciaForm().MdiParent, frmMDIPrincipal)
+            Dim principal = CType(entrada.MdiParent, frmMDIPrincipal)
             Assert.That(principal.Text, Does.StartWith("Recepción"))
             Assert.That(principal.SubItemGenerarZip.Enabled, Iz.False)
         Finally
