@@ -7,13 +7,14 @@ cd "$here"
 dotnet build Legalia2.slnx -nologo -v q -clp:ErrorsOnly
 ./legalia2.sh --preparar
 export MONO_IOMAP=all
+log=$(mktemp)
 runner="$HOME/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
 set +e
-xvfb-run -a mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll --noresult --labels=Before > /tmp/legalia2-tests.log 2>&1
+xvfb-run -a mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll --noresult --labels=Before > $log 2>&1
 rc=$?
 set -e
-cat /tmp/legalia2-tests.log
-passed=$(grep -m1 -oP 'Passed: \K[0-9]+' /tmp/legalia2-tests.log || echo 0)
-failed=$(grep -m1 -oP 'Failed: \K[0-9]+' /tmp/legalia2-tests.log || echo 0)
+cat $log
+passed=$(grep -m1 -oP 'Passed: \K[0-9]+' $log || echo 0)
+failed=$(grep -m1 -oP 'Failed: \K[0-9]+' $log || echo 0)
 echo "$passed passed, $failed failed"
 exit $rc
