@@ -105,14 +105,14 @@ Friend Class cDatos
     End Property
     Public ReadOnly Property NombreDirectorio() As String
         Get
-            ' Takes the last segment of PathDatos after its final backslash, so
-            ' "C:\Datos\Empresa1" gives "Empresa1". With no backslash the whole path is returned,
-            ' and with a trailing backslash the result is empty.
+            ' Takes the last segment of PathDatos after its final backslash (or slash, as Mono
+            ' lists folders), so "C:\Datos\Empresa1" gives "Empresa1". With no separator the whole
+            ' path is returned, and with a trailing one the result is empty.
             Dim NDirectorio As String
             If _PathDatos = String.Empty Then
                 NDirectorio = String.Empty
             Else
-                NDirectorio = Mid(_PathDatos, InStrRev(_PathDatos, "\") + 1)
+                NDirectorio = Mid(_PathDatos, Math.Max(InStrRev(_PathDatos, "\"), InStrRev(_PathDatos, "/")) + 1)
             End If
             Return NDirectorio
         End Get

@@ -95,13 +95,15 @@ Partial Public Class frmEntradaDatos
                 mlform = oLegalizacion
                 MostrarDatosLegalizacion()
                 Abierta = True
+            ElseIf Not oLegalizacion.ValidaEstructura Then
+                ' Carga shows its other errors itself
+                Idioma.MostrarMensaje(IdiomaC.enumMensajes.ElDirectorioNoContieneUnaLegalizacionValida, MessageBoxIcon.Error, MessageBoxButtons.OK, Nothing, Nothing, Nothing)
             End If
         Catch ex As Exception
             Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
         End Try
 
         Util.Utilidades.CursorEspera(Me, False)
-        ' Carga has already shown why the folder does not load
         If Not Abierta Then CerrarForzando()
     End Sub
 
@@ -317,9 +319,15 @@ Partial Public Class frmEntradaDatos
     ''' </summary>
     Private Function ValidarControles(ByVal cContenedor As Control) As Boolean
         Dim HayErrores As Boolean = False
-        For Each oControl As Control In cContenedor.Controls
-            If Not ValidarControl(oControl) Then HayErrores = True
-            If oControl.HasChildren AndAlso ValidarControles(oControl) Then HayErrores = True
+        ' A copy of the list: an ErrorProvider may add its own icon controls to the container
+        Dim Controles(cContenedor.Controls.Count - 1) As Control
+        cContenedor.Controls.CopyTo(Controles, 0)
+        For Each oControl As Control In Controles
+            If TypeOf oControl Is TextBoxBase OrElse TypeOf oControl Is ComboBox Then
+                If Not ValidarControl(oControl) Then HayErrores = True
+            ElseIf oControl.HasChildren AndAlso ValidarControles(oControl) Then
+                HayErrores = True
+            End If
         Next
         Return HayErrores
     End Function
