@@ -194,6 +194,20 @@ Public Class EntradaDatosTests
         Assert.That(File.Exists(mlform.PathDatos & "\DIARIO_001.PDF"), Iz.True)
         Assert.That(f.txtDenominacion.Text, Iz.EqualTo("EMPRESA EJEMPLO SL"))
         Assert.That(f.txtFechaSolicitud.Text, Iz.EqualTo(Now.ToString("ddMMyyyy")))
+        f.CerrarForzando()
+
+        ' From a ZIP of the same request
+        Dim zip As String = Path.Combine(Entorno.Raiz, nombre & ".zip")
+        Dim errorZip As String = String.Empty
+        Assert.That(New ZipUtil().CreaZip(Directory.GetFiles(origen), zip, errorZip, Nothing), Iz.True)
+        i = New frmImportarLegalizacion
+        i.Show()
+        i.txtRutaZip.Text = zip
+        i.txtNombreLega.Text = nombre & "Z"
+        i.txtDescripcionLega.Text = "Cuentas anuales 2024"
+        i.btnImportar.PerformClick()
+        Assert.That(mlform.Datos.NombreDirectorio, Iz.EqualTo(nombre & "Z"))
+        Assert.That(Instancia.ObtenerInstanciaForm().txtCifNif.Text, Iz.EqualTo("B12345674"))
     End Sub
 
     <Test>
@@ -254,6 +268,29 @@ Public Class EntradaDatosTests
         f.Validar()
         Assert.That(errores, Does.Contain("Falta el domicilio del empresario."))
         Assert.That(f.ActiveControl, Iz.SameAs(f.txtDomicilio))
+    End Sub
+
+    <Test>
+    Public Sub J9_DatosDeLaLegalizacionGuardaYRenombra()
+        Dim dir = CrearLegalizacion("RENOMBRAR")
+        Dim nuevo As String = "RENOMBRADA" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim f = Abrir(dir)
+        f.txtFax.Text = "910000001"
+        f.PendienteGuardar = True
+
+        ' The pending change is saved first (Yes), then the dialog renames the folder
+        Responder(DialogResult.Yes)
+        AlAbrirse("frmDatosLegalizacion", Sub(frm)
+                                              Dim d = CType(frm, frmDatosLegalizacion)
+                                              d.txtNombreLega.Text = nuevo
+                                              d.btnAceptar.PerformClick()
+                                          End Sub)
+        Global.Legalia2.My.MyProject.Forms.frmMDIPrincipal.DatosLegalizacionStripMenuItem.PerformClick()
+
+        Assert.That(Directory.Exists(dir), Iz.False)
+        Assert.That(mlform.Datos.NombreDirectorio, Iz.EqualTo(nuevo))
+        Assert.That(LeerDatos(mlform.PathDatos), Does.Contain("110910000001"))
+        Assert.That(Instancia.ObtenerInstanciaForm().txtFax.Text, Iz.EqualTo("910000001"))
     End Sub
 
     <Test>
