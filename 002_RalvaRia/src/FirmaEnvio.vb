@@ -13,6 +13,7 @@ Public Class FirmaEnvio
     Private _zipgeneradocorrectamente As Boolean = False
     Private _zipenvidadocorrectamente As Boolean = False
     Private _ficherosrespuestageneradoscorrectamente As Boolean = False
+    Private _esreenvio As Boolean = False
     Private WithEvents _vprogreso As cProgreso = Nothing 'cProgreso
 
 #Region " Funciones Privadas "
@@ -391,6 +392,28 @@ Public Class FirmaEnvio
         Xml.EscribeTexto(vbTab)
         Xml.EscribeNodo("NombreFicheroAcuseEntrada", strNombreFicheroAcuseEntrada, True)
         Xml.EscribeTexto(Environment.NewLine)
+        ' Lo que Legalia2 guarda para un reenvío: si el envío falló después de salir el ZIP
+        ' entero, el presentante elegido y los datos suyos que el usuario completó.
+        Dim strCodAccesoNif As String = String.Empty
+        Dim intPresentante As Integer = Tramite.IndiceListaIdentificacion_Presentante_Seleccionado
+        If intPresentante >= 0 AndAlso intPresentante < Tramite.Lista_Identificacion_Presentante.Count Then
+            strCodAccesoNif = Tramite.Lista_Identificacion_Presentante(intPresentante).COD_ACCESONIF
+        End If
+        Xml.EscribeTexto(vbTab)
+        Xml.EscribeNodo("EnvioReintentable", If(Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorEnviarTramite AndAlso Tramite.EnvioTramiteCompletado, "S", String.Empty), True)
+        Xml.EscribeTexto(Environment.NewLine)
+        Xml.EscribeTexto(vbTab)
+        Xml.EscribeNodo("CodAccesoNif", strCodAccesoNif, True)
+        Xml.EscribeTexto(Environment.NewLine)
+        Xml.EscribeTexto(vbTab)
+        Xml.EscribeNodo("PresentanteNombreConfirmado", Tramite.PresentanteNombreConfirmado, True)
+        Xml.EscribeTexto(Environment.NewLine)
+        Xml.EscribeTexto(vbTab)
+        Xml.EscribeNodo("PresentanteApellidosConfirmados", Tramite.PresentanteApellidosConfirmados, True)
+        Xml.EscribeTexto(Environment.NewLine)
+        Xml.EscribeTexto(vbTab)
+        Xml.EscribeNodo("PresentanteCorreoElectronicoConfirmado", Tramite.PresentanteCorreoElectronicoConfirmado, True)
+        Xml.EscribeTexto(Environment.NewLine)
         Xml.EscribeFinNodo("RalvaRia-Respuesta")
         Return Xml.Contenido
 
@@ -485,6 +508,14 @@ Public Class FirmaEnvio
         Try
             _zipgeneradocorrectamente = False
             _zipenvidadocorrectamente = False
+
+            ' A resend sends the ZIP already built and signed.
+            If _esreenvio Then
+                _zipgeneradocorrectamente = True
+                _zipenvidadocorrectamente = EnviarTramite()
+                e.Cancel = Not _zipenvidadocorrectamente
+                Return
+            End If
 
             Dim DocFirmaeFirmado As New cFirmaeDoc
             ' A signing failure only cancels the work; this handler assigns no response code for
@@ -706,7 +737,65 @@ Public Class FirmaEnvio
                             PresentanteCorreoElectronicoConfirmado As String,
                             ByRef CodigoRespuesta As eCodigoRespuesta,
                             ByRef XmlRespuesta As String) As Boolean
-        Throw New NotImplementedException()
+        Dim caderror As String = String.Empty
+        Try
+            CodigoRespuesta = eCodigoRespuesta.ErrorNoContemplado
+            XmlRespuesta = String.Empty
+
+            If Not Inicializa(caderror) Then
+                Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorNoContemplado, caderror)
+                Return False
+            End If
+            Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorNoContemplado
+            _esreenvio = True
+
+            Tramite.ParametrosEntrada.CodigoAplicacion = CodigoAplicacion.ToUpper
+            If Not Tramite.CargarZipEnviado(PathFicheroEnviado, caderror) Then
+                Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorParametrosEntrada, caderror)
+                Return False
+            End If
+
+            ' The presenter of the first attempt; the data the user completed then go again.
+            Dim presentante As New ceDocIdentificacionPresentante
+            presentante.COD_ACCESONIF = CodAccesoNif
+            presentante.Tipo_Personalidad = If(Formato.ValorNulo(PresentanteApellidosConfirmados), "2", "1")
+            presentante.PendienteCompletarNombre = Not Formato.ValorNulo(PresentanteNombreConfirmado)
+            presentante.PendienteCompletarCorreoElectronico = Not Formato.ValorNulo(PresentanteCorreoElectronicoConfirmado)
+            Tramite.Lista_Identificacion_Presentante = New List(Of ceDocIdentificacionPresentante) From {presentante}
+            Tramite.IndiceListaIdentificacion_Presentante_Seleccionado = 0
+            Tramite.PresentanteNombreConfirmado = If(PresentanteNombreConfirmado, String.Empty)
+            Tramite.PresentanteApellidosConfirmados = If(PresentanteApellidosConfirmados, String.Empty)
+            Tramite.PresentanteCorreoElectronicoConfirmado = If(PresentanteCorreoElectronicoConfirmado, String.Empty)
+
+            If Not SeleccionarCertificados() Then Return False
+
+            ServicePointManager.SecurityProtocol = CType(System.Net.SecurityProtocolType.Tls12, SecurityProtocolType)
+
+            _vprogreso = New cProgreso(True, True)
+            _vprogreso.Iniciar(Idioma.ObtenerMensaje(cIdioma.enumMensajes.FirmaYEnvio))
+            _vprogreso.FinalizarProgreso()
+            _vprogreso = Nothing
+
+            If Not _zipenvidadocorrectamente Then Return False
+
+            _ficherosrespuestageneradoscorrectamente = GenerarFicherosRespuestaCorrecta()
+            If Not _ficherosrespuestageneradoscorrectamente Then Return False
+
+            Tramite.AsignaRespuesta(eCodigoRespuesta.Correcta)
+            Return True
+
+        Catch ex As Exception
+            Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorFirmaEnvio, ex.Message)
+
+        Finally
+            _esreenvio = False
+            If Not _vprogreso Is Nothing Then _vprogreso.FinalizarProgreso()
+            CodigoRespuesta = Tramite.CodigoRespuesta
+            XmlRespuesta = GenerarXmlRespuesta(_zipgeneradocorrectamente, _zipenvidadocorrectamente)
+
+        End Try
+
+        Return False
     End Function
 
 #End Region
