@@ -13,7 +13,7 @@ Friend Class cConfiguracion
 
     Friend Class cServicio
         ''' <summary>Dirección base del servicio del registro, sin "/" final.</summary>
-        Public Property UrlBase As String = "https://127.0.0.1:8443"
+        Public Property UrlBase As String = "https://localhost:8443"
         Public Property Encoding As String = "UTF-8"
         Public Property MegaBytesMaximosEnvio As Integer = 300
         Public Property MiliSegundosTimeOutTotal As Integer = 60000
