@@ -24,15 +24,15 @@ Friend Class ceDocIdentificacionPresentante
         Correo_Electronico = ceDocDatosFacturacion.Texto(nodo, "Datos_Contacto/Correo_Electronico")
         PendienteCompletarNombre = ValorNulo(Nombre) OrElse (Tipo_Personalidad = "1" AndAlso ValorNulo(Apellidos))
         PendienteCompletarCorreoElectronico = ValorNulo(Correo_Electronico)
+        Dim nombreCompleto As String = (Nombre & " " & Apellidos).Trim
+        Descripcion = If(ValorNulo(nombreCompleto), COD_ACCESONIF, nombreCompleto & " (" & COD_ACCESONIF & ")")
     End Sub
 
-    Public ReadOnly Property Descripcion As String
-        Get
-            Dim nombreCompleto As String = (Nombre & " " & Apellidos).Trim
-            If ValorNulo(nombreCompleto) Then Return COD_ACCESONIF
-            Return nombreCompleto & " (" & COD_ACCESONIF & ")"
-        End Get
-    End Property
+    ''' <summary>
+    ''' Texto del presentante en la lista, fijado al leerlo: completar sus datos no lo cambia, y el
+    ''' formulario lo sigue encontrando en la lista.
+    ''' </summary>
+    Public Property Descripcion As String = String.Empty
 
     Public ReadOnly Property DescripcionDetallada As String
         Get
