@@ -20,6 +20,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 Public Module Servidor
 
     Public Const kYaEnviado As String = "El envío que está intentando realizar ya se llevó a cabo con éxito"
+    Private Const kDeclaracion As String = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf
 
     Private _certificado As X509Certificate2
     Private _pathDatos As String
@@ -252,7 +253,7 @@ Public Module Servidor
         File.AppendAllText(Path.Combine(_almacen, "emitidos.txt"), idTramite & vbLf)
 
         Dim sb As New StringBuilder
-        Using xml As XmlWriter = XmlWriter.Create(sb, New XmlWriterSettings With {.Indent = True})
+        Using xml As XmlWriter = XmlWriter.Create(sb, New XmlWriterSettings With {.Indent = True, .OmitXmlDeclaration = True})
             xml.WriteStartElement("CORPME-eDoc")
             xml.WriteAttributeString("Version", "1.0")
             xml.WriteAttributeString("Tipo_Mensaje", "SOLICITUD_TRAMITE")
@@ -295,7 +296,7 @@ Public Module Servidor
             xml.WriteEndElement()
             xml.WriteEndElement()
         End Using
-        Return sb.ToString.Replace("utf-16", "UTF-8")
+        Return kDeclaracion & sb.ToString
     End Function
 
     ''' <summary>
@@ -367,7 +368,7 @@ Public Module Servidor
         File.AppendAllText(Path.Combine(_almacen, "recibidos.txt"), idTramite & "|" & ahora.Year & "/" & numero & vbLf)
 
         Dim acuse As New StringBuilder
-        Using xml As XmlWriter = XmlWriter.Create(acuse, New XmlWriterSettings With {.Indent = True})
+        Using xml As XmlWriter = XmlWriter.Create(acuse, New XmlWriterSettings With {.Indent = True, .OmitXmlDeclaration = True})
             xml.WriteStartElement("Acuse_Entrada")
             xml.WriteElementString("Id_Tramite", idTramite)
             xml.WriteElementString("Tipo_Registro", Texto(partes, "tipoRegistro"))
@@ -403,12 +404,12 @@ Public Module Servidor
         End Using
 
         Dim ne As New StringBuilder
-        ne.Append("<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf)
+        ne.Append(kDeclaracion)
         ne.Append("<CORPME-eDoc Version=""1.0"" Tipo_Mensaje=""NE"" Tipo_Registro=""" & Global.System.Security.SecurityElement.Escape(Texto(partes, "tipoRegistro")) &
                   """ Codigo_Registro=""" & Global.System.Security.SecurityElement.Escape(codigoRegistro) & """ Id_Tramite=""" & idTramite & """>" & vbLf)
         ne.Append("<Id_Tramite>" & idTramite & "</Id_Tramite>" & vbLf)
         ne.Append("<NumEntradaMercantil><Libro>1</Libro><Anyo>" & ahora.Year & "</Anyo><Numero>" & numero & "</Numero></NumEntradaMercantil>" & vbLf)
-        ne.Append("<Base64><Contenido>" & Convert.ToBase64String(Encoding.UTF8.GetBytes(acuse.ToString.Replace("utf-16", "UTF-8"))) & "</Contenido></Base64>" & vbLf)
+        ne.Append("<Base64><Contenido>" & Convert.ToBase64String(Encoding.UTF8.GetBytes(kDeclaracion & acuse.ToString)) & "</Contenido></Base64>" & vbLf)
         ne.Append("</CORPME-eDoc>" & vbLf)
         Console.WriteLine("  -> entrada " & ahora.Year & "/" & numero & " para " & idTramite)
         Return ne.ToString
