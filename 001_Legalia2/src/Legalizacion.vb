@@ -1469,9 +1469,10 @@ Friend Class Legalizacion
 
 
                 ' Large files are copied with the shell progress dialog. Cancelling it throws, and
-                ' the Catch reports the import as failed.
+                ' the Catch reports the import as failed. The shared FileIO.FileSystem member is used
+                ' because My.Computer.FileSystem's overload with a UIOption fails on Mono.
                 If HayQueCopiarFicheroConProgreso(PathFicheroOrigen) Then
-                    My.Computer.FileSystem.CopyFile(PathFicheroOrigen, PathFicheroDestinoInicial, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
+                    Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(PathFicheroOrigen, PathFicheroDestinoInicial, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
                 Else
                     System.IO.File.Copy(PathFicheroOrigen, PathFicheroDestinoInicial)
                 End If
@@ -1576,7 +1577,7 @@ Friend Class Legalizacion
                         NombreFichero = DameNombreFichero(QueTipoDeLibro, Libros(indicelibro).Ficheros(indicefichero).Numero, QueExtensionFichero, NombreFicheroDestinoInicial)
                         PathFicheroDestinoInicial = System.IO.Path.Combine(_PathDatos, "_aux_" & NombreFichero)
                         If HayQueCopiarFicheroConProgreso(PathFicheroImportar) Then
-                            My.Computer.FileSystem.CopyFile(PathFicheroImportar, PathFicheroDestinoInicial, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
+                            Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(PathFicheroImportar, PathFicheroDestinoInicial, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
                         Else
                             System.IO.File.Copy(PathFicheroImportar, PathFicheroDestinoInicial)
                         End If

@@ -81,7 +81,7 @@ Friend Class cAdjuntosPdf
         '   PathFicheroOrigen   --> Fichero que se quiere añadir
         '   CopiaConProgreso    --> True(*) Si se desea mostrar el estado de progreso de la operaciópn False(*) En caso de no querer que se muestre
         '
-        '(*) En caso de mostrar el progreso de la operación, se usará My.Computer.FileSystem.CopyFile con UIOption.AllDialogs
+        '(*) En caso de mostrar el progreso de la operación, se usará FileIO.FileSystem.CopyFile con UIOption.AllDialogs
         '(*) En caso de no mostrar el progreso de la operación, se usará System.IO.File.Copy
         'Esta indicado para utilizar si se quiere mostrar progreso de la copia en el caso de ficheros voluminosos como pudieran ser los PPF
         'Tambien por si se quiere mostrar el mensaje de error ya que el modulo substituye los posibles mensajes ya que nos los quedamos.
@@ -136,7 +136,7 @@ Friend Class cAdjuntosPdf
             If CopiaConProgreso = True Then
                 ' With ThrowException, cancelling the progress dialog raises an exception, so
                 ' the list below is not updated.
-                My.Computer.FileSystem.CopyFile(PathFicheroOrigen, pPathFicheroDestinoAbsoluto, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
+                FileIO.FileSystem.CopyFile(PathFicheroOrigen, pPathFicheroDestinoAbsoluto, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
             Else
                 System.IO.File.Copy(PathFicheroOrigen, pPathFicheroDestinoAbsoluto) 'La forma antigua de copiar el fichero
             End If

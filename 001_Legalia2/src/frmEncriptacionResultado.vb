@@ -50,6 +50,8 @@ Public Class frmEncriptacionResultado
                     Me.txtFicheroSalida.Text = System.IO.Path.GetFileName(_FicheroSalida)
                     Me.txtFicheroSalida.Visible = True
                     Me.lblFicheroSalida.Visible = True
+                    Me.chkMensajeEncriptadoLegalizacion.Visible = True
+                    Me.lblMensajeEncriptadoLegalizacion.Visible = True
 
                 Case eModoApertura.EncriptadoManual
                     Me.Text = Me.lblTituloEncriptadoManual.Text
@@ -121,9 +123,15 @@ Public Class frmEncriptacionResultado
         End Try
     End Sub
 
+    ''' <summary>
+    ''' "No volver a mostrar" turns off this window after a book is encrypted in the request.
+    ''' </summary>
     Private Sub GuardaConfiguracion()
         Try
-
+            If _ModoApertura = eModoApertura.EncriptadoEnLaLegalizacion AndAlso Me.chkMensajeEncriptadoLegalizacion.Checked Then
+                MGeneral.Configuracion.MostrarMensajeAlEncriptarEnLegalizacion = False
+                MGeneral.Configuracion.GuardaConfiguracion()
+            End If
         Catch ex As Exception
             MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.ToString, Nothing, Nothing)
         End Try
