@@ -1912,7 +1912,7 @@ Friend Class Legalizacion
                 Exit Function
             End If
 
-            System.Diagnostics.Process.Start(PathFicheroAuxiliar)
+            Util.Utilidades.AbrirDocumento(PathFicheroAuxiliar)
             VerLibroFichero = True
 
         Catch exc As Exception

@@ -85,10 +85,9 @@ Public Class frmEspecificarLibros
     End Sub
 
     ''' <summary>
-    ''' Empty fields for a new file, with no row selected.
+    ''' Empty fields for a new file.
     ''' </summary>
     Private Sub LimpiaCampos()
-        lsvLibros.SelectedItems.Clear()
         cboTipoLibro.SelectedIndex = -1
         txtDescripcion.Text = String.Empty
         txtNumero.Text = String.Empty
@@ -142,8 +141,10 @@ Public Class frmEspecificarLibros
                     txtFichero.Text = .Ficheros(indicefichero).PathFichero
                     chkEncriptar.Checked = .Ficheros(indicefichero).EsEncriptado
                 End With
+                Call ActivaControles()
+            Else
+                Call LimpiaCampos()
             End If
-            Call ActivaControles()
         Catch ex As Exception
             MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message)
         End Try
