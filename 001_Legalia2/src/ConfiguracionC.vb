@@ -1486,7 +1486,7 @@ Class ConfiguracionC
             Dim downloader As New System.Net.WebClient
             downloader.CachePolicy = New System.Net.Cache.RequestCachePolicy(System.Net.Cache.RequestCacheLevel.NoCacheNoStore)
             downloader.DownloadFile(_CentralUrlSetup, ficherosetupdestino)
-            System.Diagnostics.Process.Start(ficherosetupdestino)
+            Util.Utilidades.AbrirDocumento(ficherosetupdestino)
 
             ' Cierra la aplicación
             Instancia.CerrarAplicacion()

@@ -1911,7 +1911,7 @@ Friend Class Legalizacion
                 Exit Function
             End If
 
-            System.Diagnostics.Process.Start(PathFicheroAuxiliar)
+            Util.Utilidades.AbrirDocumento(PathFicheroAuxiliar)
             VerLibroFichero = True
 
         Catch exc As Exception
@@ -3061,11 +3061,8 @@ Friend Class Legalizacion
             ' The portal receives the encoded local path of the ZIP with the attachment list
             ' appended, as operation 112.
             Dim path2 As String = MGeneral.Configuracion.UrlPortal & "?tipoOperacion=112&ficheroZip=" & PathFicheroCodificado
-            Dim strNavegadorCommand As String = "iexplore"
-            Dim unProceso As New System.Diagnostics.Process
-            unProceso.StartInfo = New ProcessStartInfo(strNavegadorCommand, path2)
             Try
-                unProceso.Start()
+                Util.Utilidades.AbrirDocumento(path2)
             Catch ex1 As Exception
                 ErrorOcurrido.GeneraError(_MostrarMensajes, IdiomaC.enumMensajes.ErrorNavegadorPortal)
                 Exit Function

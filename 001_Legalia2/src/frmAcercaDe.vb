@@ -32,15 +32,15 @@ Public Class frmAcercaDe
 #End Region
 
     Private Sub pbxColegio_Click(sender As Object, e As EventArgs) Handles pbxColegio.Click
-        Process.Start("https://www.colegio.example")
+        Util.Utilidades.AbrirDocumento("https://www.colegio.example")
     End Sub
 
     Private Sub pbxSip_Click(sender As Object, e As EventArgs) Handles pbxSip.Click
-        Process.Start("http://www.sistemas.example")
+        Util.Utilidades.AbrirDocumento("http://www.sistemas.example")
     End Sub
 
     Private Sub pbxgalroRo_Click(sender As Object, e As EventArgs) Handles pbxgalroRo.Click
-        Process.Start("http://www.comercio.example")
+        Util.Utilidades.AbrirDocumento("http://www.comercio.example")
     End Sub
     Private Sub frmAcercaDe_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         Try

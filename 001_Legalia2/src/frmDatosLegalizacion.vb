@@ -159,7 +159,7 @@ Public Class frmDatosLegalizacion
         If Not System.IO.File.Exists(MGeneral.mlform.PathFicheroAcuseEntrada) Then
             MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroInexistente, MessageBoxIcon.Error, MessageBoxButtons.OK, MGeneral.mlform.PathFicheroAcuseEntrada, Nothing, Nothing)
         Else
-            System.Diagnostics.Process.Start(MGeneral.mlform.PathFicheroAcuseEntrada)
+            Util.Utilidades.AbrirDocumento(MGeneral.mlform.PathFicheroAcuseEntrada)
         End If
     End Sub
 

@@ -254,9 +254,8 @@ Public Class frmMDIPrincipal
         If Not File.Exists(FicAyuda) Then
             Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroInexistente, MessageBoxIcon.Error, MessageBoxButtons.OK, FicAyuda, Nothing, Nothing)
         Else
-            ' Process.Start on a document path opens it with the application Windows associates
-            ' with its extension.
-            System.Diagnostics.Process.Start(FicAyuda)
+            ' Opens it with the application the system associates with its extension.
+            Util.Utilidades.AbrirDocumento(FicAyuda)
         End If
     End Sub
 

@@ -26,6 +26,6 @@ Public Class frmPoliticaPrivacidad
 
     Private Sub lnklblPoliticaPrivacidad_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnklblPoliticaPrivacidad.LinkClicked
         Dim target As String = "https://www.portal.example/privacidad.do"
-        System.Diagnostics.Process.Start(target)
+        Util.Utilidades.AbrirDocumento(target)
     End Sub
 End Class

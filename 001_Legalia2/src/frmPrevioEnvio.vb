@@ -183,7 +183,7 @@ Public Class frmPrevioEnvio
                 Exit Sub
             End If
             ' Opens the file with whatever program the shell has associated with it.
-            System.Diagnostics.Process.Start(strPathFichero)
+            Util.Utilidades.AbrirDocumento(strPathFichero)
 
         Catch ex As Exception
             Call Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message)

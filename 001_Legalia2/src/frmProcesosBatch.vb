@@ -51,7 +51,7 @@ Public Class frmProcesosBatch
 
     Private Sub btnAbrirDirectorio_Click(sender As Object, e As EventArgs) Handles btnAbrirDirectorio.Click
         If txtDirectorio.Text <> String.Empty Then
-            Shell("explorer.exe root = " + Me.txtDirectorio.Text, vbNormalFocus)
+            Util.Utilidades.AbrirDocumento(Me.txtDirectorio.Text)
         End If
 
     End Sub
@@ -152,13 +152,13 @@ Public Class frmProcesosBatch
 
     Private Sub btnAbrirLog_Click(sender As Object, e As EventArgs) Handles btnAbrirLog.Click
         If txtLog.Text <> String.Empty Then
-            ' The log only exists once a batch run has written it. Process.Start then opens it
+            ' The log only exists once a batch run has written it. AbrirDocumento then opens it
             ' with its associated program.
             If Not System.IO.File.Exists(txtLog.Text) Then
                 MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroInexistente, MessageBoxIcon.Error, MessageBoxButtons.OK, txtLog.Text)
                 Exit Sub
             End If
-            Process.Start(txtLog.Text)
+            Util.Utilidades.AbrirDocumento(txtLog.Text)
         End If
     End Sub
 

@@ -15,7 +15,7 @@ Public Class frmVersionFramework
         btnAceptar.Focus()
     End Sub
     Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
-        Process.Start("https://www.microsoft.com/es-es/download/details.aspx?id=42642")
+        Util.Utilidades.AbrirDocumento("https://www.microsoft.com/es-es/download/details.aspx?id=42642")
         Close()
     End Sub
 End Class
