@@ -1,11 +1,13 @@
 #!/bin/bash
 # Builds both projects, the stand-ins and the tests, then runs every NUnit test project under Mono
-# (in Xvfb, since some tests create forms). Prints "N passed, N failed" at the end.
+# (in Xvfb, since some tests create forms), with the test certificates of the registry stand-in
+# installed in Mono's stores. Prints "N passed, N failed" at the end.
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 cd "$here"
 dotnet build Legalia2.slnx -nologo -v q -clp:ErrorsOnly
 ./legalia2.sh --preparar
+stubs/RegistryServer/test-cert.sh > /dev/null
 export MONO_IOMAP=all
 log=$(mktemp)
 runner="$HOME/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
