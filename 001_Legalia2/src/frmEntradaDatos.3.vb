@@ -104,8 +104,9 @@ Partial Public Class frmEntradaDatos
     End Sub
 
     ''' <summary>
-    ''' A request that does not validate shows its rules instead of a ZIP. A sent ZIP is never
-    ''' replaced, and an existing one only when the user accepts.
+    ''' A request that does not validate shows its rules instead of a ZIP. A ZIP already sent (the
+    ''' portal leaves the request in Normal mode) or already generated is replaced only when the
+    ''' user accepts; the new one clears Enviado.
     ''' </summary>
     Private Sub OperacionGenerarZip()
         If mlform.Valida() = kLegalizacion.enumResultadoValidacion.NoValida Then
@@ -113,11 +114,9 @@ Partial Public Class frmEntradaDatos
             Exit Sub
         End If
         If Not Util.Formato.ValorNulo(mlform.Datos.Enviado) Then
-            Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroZipYaEnviado, MessageBoxIcon.Exclamation)
-            Exit Sub
-        End If
-        If Not Util.Formato.ValorNulo(mlform.Datos.NombreZip) AndAlso System.IO.File.Exists(mlform.PathFicheroZip) Then
-            If Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroZipYaGenerado, MessageBoxIcon.Question, MessageBoxButtons.OKCancel) <> DialogResult.OK Then Exit Sub
+            If Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroZipYaEnviado, MessageBoxIcon.Exclamation, MessageBoxButtons.OKCancel) <> DialogResult.OK Then Exit Sub
+        ElseIf Not Util.Formato.ValorNulo(mlform.Datos.NombreZip) AndAlso System.IO.File.Exists(mlform.PathFicheroZip) Then
+            If Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroZipYaGenerado, MessageBoxIcon.Exclamation, MessageBoxButtons.OKCancel) <> DialogResult.OK Then Exit Sub
         End If
 
         ' frmNombreZip proposes NombreZipPorDefecto and refuses a name holding ".ZIP".

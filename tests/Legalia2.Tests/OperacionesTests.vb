@@ -17,21 +17,20 @@ Public Class OperacionesTests
         ' Messages go to the console instead of a modal box.
         _ModoBatch = MGeneral.ModoBatch
         MGeneral.ModoBatch = True
-        _Formulario = New frmEntradaDatos
     End Sub
 
     <TearDown>
     Public Sub Terminar()
-        _Formulario.Dispose()
-        MGeneral.mlform = Nothing
+        Dim f As frmEntradaDatos = Instancia.ObtenerInstanciaForm()
+        If f IsNot Nothing AndAlso Not f.IsDisposed Then f.CerrarForzando()
         MGeneral.ModoBatch = _ModoBatch
     End Sub
 
     ''' <summary>
-    ''' Writes the request of JOBS.md §4.4 with a second book (MAYOR_001.PDF) and loads it into
-    ''' mlform. Without line 105 it does not validate.
+    ''' Writes the request of JOBS.md §4.4 with a second book (MAYOR_001.PDF) and opens it in the
+    ''' request form, as frmAbrirLegalizacion does. Without line 105 it does not validate.
     ''' </summary>
-    Private Shared Function NuevaLegalizacion(Optional ByVal Valida As Boolean = True) As String
+    Private Function NuevaLegalizacion(Optional ByVal Valida As Boolean = True) As String
         Dim dir As String = Path.Combine(Configuracion.PathDatos, "OPER" & Guid.NewGuid.ToString("N").Substring(0, 8))
         Directory.CreateDirectory(dir)
         File.WriteAllText(Path.Combine(dir, "DIARIO_001.PDF"), "%PDF-1.4 diario")
@@ -44,8 +43,10 @@ Public Class OperacionesTests
         File.WriteAllText(Path.Combine(dir, "DATOS.TXT"), datos.Replace("|", vbCrLf) & vbCrLf)
         File.WriteAllText(Path.Combine(dir, "NOMBRES.TXT"), "DIARIO_001.PDF" & vbCrLf & "MAYOR_001.PDF" & vbCrLf)
         File.WriteAllText(Path.Combine(dir, "DESC.TXT"), "Cuentas anuales 2023" & vbCrLf & "Formato=2" & vbCrLf & "Ejercicio=2023" & vbCrLf)
-        MGeneral.mlform = New Legalizacion(True)
-        Assert.That(MGeneral.mlform.Carga(dir), Iz.True)
+        _Formulario = Instancia.ObtenerNuevaInstanciaForm()
+        _Formulario.Show()
+        _Formulario.Abrir(dir)
+        Assert.That(MGeneral.mlform, Iz.Not.Null)
         Return dir
     End Function
 
@@ -133,7 +134,8 @@ Public Class OperacionesTests
                                      _Formulario.Operacion(frmEntradaDatos.enumTipoOperacion.Imprimir)
                                  End Sub)
 
-        Assert.That(vistos, Has.None.EqualTo("frmNombreZip"))
+        ' The rules instead of frmNombreZip, and instead of the PDF
+        Assert.That(vistos, Iz.EqualTo({"frmComprobarReglas", "frmComprobarReglas"}))
         Assert.That(Directory.GetFiles(dir, "*.ZIP"), Iz.Empty)
         Assert.That(File.Exists(Path.Combine(dir, "Instancia.Pdf")), Iz.False)
     End Sub
