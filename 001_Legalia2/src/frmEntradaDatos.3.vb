@@ -92,7 +92,10 @@ Partial Public Class frmEntradaDatos
     ''' </summary>
     Private Sub OperacionGenerarHuellas()
         If mlform.Modo = enumModo.Normal Then
-            If Not mlform.GenerarHuellas() Then
+            IniciarProgreso(100)
+            Dim generadas As Boolean = mlform.GenerarHuellas()
+            FinalizarProgreso()
+            If Not generadas Then
                 Idioma.MostrarMensaje(IdiomaC.enumMensajes.NoSeHaPodidoGenerarLasHuellas, MessageBoxIcon.Error)
                 Exit Sub
             End If
@@ -126,7 +129,11 @@ Partial Public Class frmEntradaDatos
         If Not RetornoFormulario Then Exit Sub
 
         ' The model shows its own errors.
-        If mlform.GenerarZip(fnombre.txtNombreZip.Text & ".ZIP") <> Legalizacion.enumResultadoZip.Correcto Then Exit Sub
+        ' Two processes: the fingerprints, then the packing.
+        IniciarProgreso(50, 50)
+        Dim resultado As Legalizacion.enumResultadoZip = mlform.GenerarZip(fnombre.txtNombreZip.Text & ".ZIP")
+        FinalizarProgreso()
+        If resultado <> Legalizacion.enumResultadoZip.Correcto Then Exit Sub
 
         ' A limit of 0 or less disables the warning.
         If Configuracion.BytesAvisoZip > 0 AndAlso New System.IO.FileInfo(mlform.PathFicheroZip).Length > Configuracion.BytesAvisoZip Then
@@ -145,7 +152,10 @@ Partial Public Class frmEntradaDatos
             Validar()
             Exit Sub
         End If
-        If Not mlform.GeneraInstancia() Then Exit Sub
+        IniciarProgreso(100)
+        Dim generada As Boolean = mlform.GeneraInstancia()
+        FinalizarProgreso()
+        If Not generada Then Exit Sub
         Util.Utilidades.AbrirDocumento(mlform.PathFicheroInstancia)
     End Sub
 
@@ -188,11 +198,26 @@ Partial Public Class frmEntradaDatos
         If Not RetornoFormulario Then Exit Sub
 
         Dim nombres As String = String.Empty
-        If Not mlform.EncriptarTodosLosLibros(nombres) Then Exit Sub
+        IniciarProgreso(100)
+        Dim encriptados As Boolean = mlform.EncriptarTodosLosLibros(nombres)
+        FinalizarProgreso()
+        If Not encriptados Then Exit Sub
         Dim fresultado As New frmEncriptacionResultado(frmEncriptacionResultado.eModoApertura.EncriptadosTodosLibros, Encriptacion.ObtenerResultadoEncriptacion, nombres)
         fresultado.WindowState = FormWindowState.Normal
         fresultado.StartPosition = FormStartPosition.CenterScreen
         fresultado.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' The model's progress bar (none in batch) needs one share per process of the operation, set
+    ''' before it runs.
+    ''' </summary>
+    Private Sub IniciarProgreso(ByVal PorcentajeProceso1 As Integer, Optional ByVal PorcentajeProceso2 As Integer = 0)
+        If mlform.vProgreso IsNot Nothing Then mlform.vProgreso.Inicializa(PorcentajeProceso1, PorcentajeProceso2)
+    End Sub
+
+    Private Sub FinalizarProgreso()
+        If mlform IsNot Nothing AndAlso mlform.vProgreso IsNot Nothing Then mlform.vProgreso.Finaliza()
     End Sub
 
     ''' <summary>
