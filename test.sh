@@ -10,7 +10,7 @@ dotnet build Legalia2.slnx -nologo -v q -clp:ErrorsOnly
 stubs/RegistryServer/test-cert.sh > /dev/null
 export MONO_IOMAP=all
 log=$(mktemp)
-runner="$HOME/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
+runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
 set +e
 xvfb-run -a mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll --noresult --labels=Before --timeout=120000 > $log 2>&1
 rc=$?
