@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' Enviar as the program joins it: frmEntradaDatos.Operacion → ceDoc.EnviarPorServicio → RalvaRia
