@@ -12,7 +12,7 @@ export MONO_IOMAP=all
 log=$(mktemp)
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
 set +e
-xvfb-run -a mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll --noresult --labels=Before --timeout=120000 > $log 2>&1
+xvfb-run -a mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll --noresult --labels=Before --timeout=120000 --agents=1 > $log 2>&1
 rc=$?
 set -e
 cat $log
