@@ -1,3 +1,7 @@
+' Every test on one STA thread kind: Mono's Windows Forms hangs a later dialog when an earlier test
+' created windows from another apartment.
+<Assembly: Apartment(Threading.ApartmentState.STA)>
+
 ''' <summary>
 ''' Runs once before every test of the assembly: a fresh, empty UserProfile, then the program's own
 ''' start-up loading (MGeneral.CargaGlobales), as My.MyApplication does before the main window.
