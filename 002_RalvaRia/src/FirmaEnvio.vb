@@ -400,7 +400,7 @@ Public Class FirmaEnvio
             strCodAccesoNif = Tramite.Lista_Identificacion_Presentante(intPresentante).COD_ACCESONIF
         End If
         Xml.EscribeTexto(vbTab)
-        Xml.EscribeNodo("EnvioReintentable", If(Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorEnviarTramite AndAlso Tramite.EnvioTramiteCompletado, "S", String.Empty), True)
+        Xml.EscribeNodo("EnvioReintentable", If(Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorEnviarTramite AndAlso Tramite.EnvioTramiteCompletado, "True", String.Empty), True)
         Xml.EscribeTexto(Environment.NewLine)
         Xml.EscribeTexto(vbTab)
         Xml.EscribeNodo("CodAccesoNif", strCodAccesoNif, True)
@@ -749,7 +749,6 @@ Public Class FirmaEnvio
             Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorNoContemplado
             _esreenvio = True
 
-            Tramite.ParametrosEntrada.CodigoAplicacion = CodigoAplicacion.ToUpper
             If Not Tramite.CargarZipEnviado(PathFicheroEnviado, caderror) Then
                 Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorParametrosEntrada, caderror)
                 Return False

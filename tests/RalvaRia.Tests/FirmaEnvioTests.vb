@@ -125,7 +125,7 @@ Public Class FirmaEnvioTests
         Assert.That(codigo, Iz.EqualTo(eCodigoRespuesta.ErrorEnviarTramite), xml)
         Assert.That(dialogos.Vistos, Does.Contain("RalvaRia"))
         Assert.That(Nodo(xml, "DescripcionRespuesta"), Does.Contain("00099"))
-        Assert.That(Nodo(xml, "EnvioReintentable"), Iz.EqualTo("S"))
+        Assert.That(Nodo(xml, "EnvioReintentable"), Iz.EqualTo("True"))
         Assert.That(Nodo(xml, "CodAccesoNif"), Iz.EqualTo("A87654321-02"))
         Assert.That(Nodo(xml, "PresentanteNombreConfirmado"), Iz.EqualTo("JUAN"))
         Assert.That(Nodo(xml, "PresentanteCorreoElectronicoConfirmado"), Iz.EqualTo("juan@ejemplo.example"))
