@@ -270,7 +270,7 @@ Partial Public Class frmEntradaDatos
     End Sub
 
     '---------------------------------------------------------------------------------------------------------------
-    ' CancelarPendienteGuardar / CancelaGuardar
+    ' CancelarPendienteGuardar
     ' Output        : TRUE: el usuario cancela, quien llama no debe seguir
     '                 FALSE: no habia cambios, se han guardado (Si) o se han descartado (No)
     '---------------------------------------------------------------------------------------------------------------
@@ -289,10 +289,6 @@ Partial Public Class frmEntradaDatos
             Case Else
                 Return True
         End Select
-    End Function
-
-    Public Function CancelaGuardar() As Boolean
-        Return CancelarPendienteGuardar()
     End Function
 
     '-------------------------------------------------------------------------------
@@ -836,9 +832,9 @@ Partial Public Class frmEntradaDatos
 
         Try
 
-            ' AndAlso means CancelaGuardar is asked only when preguntarguardado is True. Only the
+            ' AndAlso means CancelarPendienteGuardar is asked only when preguntarguardado is True. Only the
             ' cancel path returns False.
-            If preguntarguardado AndAlso CancelaGuardar() Then
+            If preguntarguardado AndAlso CancelarPendienteGuardar() Then
                 bretorno = False
             Else
                 ' Trimming runs before validation and saving, so both see the trimmed text.

@@ -393,7 +393,7 @@ Friend Class kLegalizacion
     ''' <summary>
     ''' Only the argument is upper-cased, so list entries must be stored in upper case. An entry
     ''' holding several ";"-separated extensions never matches. When nothing matches, the function
-    ''' returns 0, which no enum member uses.
+    ''' returns 0 (enumExtensionFichero.ERR).
     ''' </summary>
     Public Shared Function DameCodigoDeExtensionFicheroSegunExtension(ByVal Extension As String) As enumExtensionFichero
         Dim i As Integer

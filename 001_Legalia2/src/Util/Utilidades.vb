@@ -80,13 +80,13 @@ Namespace Util
 
         ''' <summary>
         ''' Opens a document, folder or URL with the program the system associates with it, or starts a
-        ''' program with its arguments. Outside Windows, where Mono cannot open a document by itself,
+        ''' program. Outside Windows, where Mono cannot open a document by itself,
         ''' documents, folders and URLs are handed to xdg-open (the URL as it is, a path with "/").
         ''' </summary>
-        Public Shared Function AbrirDocumento(ByVal Fichero As String, Optional ByVal Argumentos As String = "") As Process
+        Public Shared Function AbrirDocumento(ByVal Fichero As String) As Process
             If Environment.OSVersion.Platform = PlatformID.Win32NT OrElse
                 Fichero.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then
-                Return Process.Start(Fichero, Argumentos)
+                Return Process.Start(Fichero)
             End If
             If Not Fichero.Contains("://") Then Fichero = Fichero.Replace("\", "/")
             Return Process.Start("xdg-open", """" & Fichero & """")
