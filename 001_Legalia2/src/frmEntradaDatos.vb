@@ -241,26 +241,22 @@ Partial Public Class frmEntradaDatos
     End Sub
 
     Private Sub cboMunicipio_Enter(sender As Object, e As EventArgs) Handles cboMunicipio.Enter
-        If _estarcargandocbomunicipio Then Exit Sub
-        If cboMunicipio.Items.Count > 0 AndAlso cboProvincia.Text = _cboprovinciaoldvalue Then Exit Sub
-        _estarcargandocbomunicipio = True
-        Try
-            CargarMunicipios(cboMunicipio, cboProvincia)
-            _cboprovinciaoldvalue = cboProvincia.Text
-        Finally
-            _estarcargandocbomunicipio = False
-        End Try
+        CargarMunicipiosSiCambioProvincia(cboMunicipio, cboProvincia, _estarcargandocbomunicipio, _cboprovinciaoldvalue)
     End Sub
 
     Private Sub cboPresentanteMunicipio_Enter(sender As Object, e As EventArgs) Handles cboPresentanteMunicipio.Enter
-        If _estarcargandocbopresentantemunicipio Then Exit Sub
-        If cboPresentanteMunicipio.Items.Count > 0 AndAlso cboPresentanteProvincia.Text = _cbopresentanteprovinciaoldvalue Then Exit Sub
-        _estarcargandocbopresentantemunicipio = True
+        CargarMunicipiosSiCambioProvincia(cboPresentanteMunicipio, cboPresentanteProvincia, _estarcargandocbopresentantemunicipio, _cbopresentanteprovinciaoldvalue)
+    End Sub
+
+    Private Sub CargarMunicipiosSiCambioProvincia(ByVal cboMun As ComboBox, ByVal cboProv As ComboBox, ByRef EstarCargando As Boolean, ByRef ProvinciaAnterior As String)
+        If EstarCargando Then Exit Sub
+        If cboMun.Items.Count > 0 AndAlso cboProv.Text = ProvinciaAnterior Then Exit Sub
+        EstarCargando = True
         Try
-            CargarMunicipios(cboPresentanteMunicipio, cboPresentanteProvincia)
-            _cbopresentanteprovinciaoldvalue = cboPresentanteProvincia.Text
+            CargarMunicipios(cboMun, cboProv)
+            ProvinciaAnterior = cboProv.Text
         Finally
-            _estarcargandocbopresentantemunicipio = False
+            EstarCargando = False
         End Try
     End Sub
 
