@@ -237,8 +237,8 @@ Friend Class cAdjuntosPdf
             _Ficheros = Nothing
             _NumeroFicheros = 0
             If System.IO.Directory.Exists(_PathAdjuntos) = False Then Exit Sub 'No hay fichero de adjuntos
-            ' Only the top folder is read. On Windows the match is case-insensitive.
-            For Each FICHERO As String In System.IO.Directory.GetFiles(_PathAdjuntos, "*.pdf", System.IO.SearchOption.TopDirectoryOnly)
+            ' Only the top folder is read. The extension matches in any case.
+            For Each FICHERO As String In System.IO.Directory.GetFiles(_PathAdjuntos, "*", System.IO.SearchOption.TopDirectoryOnly).Where(Function(f) f.EndsWith(".PDF", StringComparison.OrdinalIgnoreCase))
                 _NumeroFicheros += 1
                 ReDim Preserve _Ficheros(_NumeroFicheros - 1)
                 _Ficheros(_NumeroFicheros - 1) = Nothing

@@ -112,6 +112,9 @@ Public Class OperacionesTests
             Next
         End Using
         Assert.That(entradas, Iz.EquivalentTo({"DIARIO_001.PDF", "MAYOR_001.PDF", "DATOS.TXT", "DESC.TXT", "NOMBRES.TXT"}))
+        ' A second ZIP under another name replaces the first: the folder keeps one package.
+        Assert.That(MGeneral.mlform.GenerarZip("OTRO.ZIP"), Iz.EqualTo(Legalizacion.enumResultadoZip.Correcto))
+        Assert.That(Directory.GetFiles(dir).Where(Function(f) f.ToUpper.EndsWith(".ZIP")).Select(Function(f) Path.GetFileName(f)), Iz.EqualTo({"OTRO.ZIP"}))
     End Sub
 
     <Test>
