@@ -39,6 +39,9 @@ extendedKeyUsage=clientAuth,emailProtection"
             -passout pass:$clave -inkey $n.key -in $n.pem -certfile ca.pem -out $n.pfx
     done
 fi
+# The CA of another checkout has the same name and file in Mono's TLS store: cert-sync adds this CA
+# over it, then removes it as no longer listed. The second run adds it to the emptied store.
+cert-sync --quiet --user ca.pem
 cert-sync --quiet --user ca.pem
 for h in $(certmgr -list -c My | grep -A3 "Subject Name: *CN=RALVARIA PRUEBA$" | grep -oP "Unique Hash: *\K\S+"); do
     certmgr -del -c My $h > /dev/null

@@ -11,7 +11,7 @@ Public Class BatchTests
 
     Private Shared ReadOnly Latin1 As Text.Encoding = Text.Encoding.GetEncoding("ISO-8859-1")
 
-    ' JOBS.md §4.4: a minimal valid request.
+    ' A minimal valid request.
     Private Shared ReadOnly Datos As String() = {"100MADRID", "10115022024", "102EMPRESA EJEMPLO SL", "105B12345674",
         "106CALLE MAYOR 1", "107Madrid", "10828001", "10928", "111910000000", "11228", "20112345", "204123",
         "206M-123456", "301JUAN", "302PEREZ", "30412345678Z", "311juan@example.com", "5011",

@@ -3,7 +3,7 @@ Imports System.Threading
 
 ''' <summary>
 ''' The request form (frmEntradaDatos): open, fill, save, close and the field checks, through the
-''' dialogs that lead to it (jobs J1-J9 of JOBS.md §5).
+''' dialogs that lead to it.
 ''' </summary>
 <Apartment(ApartmentState.STA)>
 Public Class EntradaDatosTests
@@ -15,7 +15,7 @@ Public Class EntradaDatosTests
         "5011" & vbCrLf & "00101Libro Diario 2023" & vbCrLf & "001021" & vbCrLf & "0010301012023" & vbCrLf & "0010431122023" & vbCrLf
 
     ''' <summary>
-    ''' A minimal valid request (JOBS.md §4.4) under PathDatos; extra lines go to the end of DESC.TXT.
+    ''' A minimal valid request under PathDatos; extra lines go to the end of DESC.TXT.
     ''' </summary>
     Private Function CrearLegalizacion(ByVal Nombre As String, Optional ByVal Datos As String = kDatos, Optional ByVal DescExtra As String = "") As String
         Dim dir As String = Configuracion.PathDatos & "\" & Nombre & Guid.NewGuid.ToString("N").Substring(0, 6)
@@ -91,7 +91,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J1_NuevoCreaLaLegalizacionYLaAbre()
+    Public Sub NuevoCreaLaLegalizacionYLaAbre()
         Dim nombre As String = "NUEVA" & Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim n As New frmNuevaLegalizacion
         n.Show()
@@ -110,7 +110,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J2_AbrirDesdeLaListaMuestraTodosLosCamposYQuedaSinCambios()
+    Public Sub AbrirDesdeLaListaMuestraTodosLosCamposYQuedaSinCambios()
         Dim dir = CrearLegalizacion("ABRIR")
         Dim a As New frmAbrirLegalizacion
         a.Show()
@@ -165,7 +165,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J3_EliminarDesdeLaListaBorraLaCarpeta()
+    Public Sub EliminarDesdeLaListaBorraLaCarpeta()
         Dim dir = CrearLegalizacion("ELIMINAR")
         Dim a As New frmAbrirLegalizacion
         a.Show()
@@ -179,7 +179,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J4_ImportarUnaCarpetaAbreLaCopia()
+    Public Sub ImportarUnaCarpetaAbreLaCopia()
         Dim origen = CrearLegalizacion("EMPRESA2023")
         Dim nombre As String = "IMPORTADA" & Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim i As New frmImportarLegalizacion
@@ -211,7 +211,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J5_GuardarEscribeLosDatosEditados()
+    Public Sub GuardarEscribeLosDatosEditados()
         Dim dir = CrearLegalizacion("GUARDAR")
         Dim f = Abrir(dir)
         f.cboTipoPersona.SelectedValue = "F"
@@ -231,7 +231,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J6_CerrarConCambiosPreguntaSiGuardar()
+    Public Sub CerrarConCambiosPreguntaSiGuardar()
         Dim dir = CrearLegalizacion("CERRAR")
         Dim f = Abrir(dir)
         f.txtDomicilio.Text = "CALLE NUEVA 2"
@@ -255,7 +255,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J8_ComprobarReglasListaLosErroresYPoneElFocoEnElCampo()
+    Public Sub ComprobarReglasListaLosErroresYPoneElFocoEnElCampo()
         Dim f = Abrir(CrearLegalizacion("REGLAS", kDatos.Replace("106CALLE MAYOR 1" & vbCrLf, "")))
         Dim errores As New List(Of String)
         AlAbrirse("frmComprobarReglas", Sub(frm)
@@ -271,7 +271,7 @@ Public Class EntradaDatosTests
     End Sub
 
     <Test>
-    Public Sub J9_DatosDeLaLegalizacionGuardaYRenombra()
+    Public Sub DatosDeLaLegalizacionGuardaYRenombra()
         Dim dir = CrearLegalizacion("RENOMBRAR")
         Dim nuevo As String = "RENOMBRADA" & Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim f = Abrir(dir)

@@ -27,7 +27,7 @@ Public Class OperacionesTests
     End Sub
 
     ''' <summary>
-    ''' Writes the request of JOBS.md §4.4 with a second book (MAYOR_001.PDF) and opens it in the
+    ''' Writes a minimal valid request with a second book (MAYOR_001.PDF) and opens it in the
     ''' request form, as frmAbrirLegalizacion does. Without line 105 it does not validate.
     ''' </summary>
     Private Function NuevaLegalizacion(Optional ByVal Valida As Boolean = True) As String
