@@ -1164,6 +1164,7 @@ Class ConfiguracionC
                     frm.WindowState = FormWindowState.Normal
                     frm.StartPosition = FormStartPosition.CenterScreen
                     frm.ShowDialog()
+                    frm.Dispose()
                 Else
                     Console.WriteLine(Idioma.ObtenerMensaje(IdiomaC.enumMensajes.Framework452NoInstalado))
                 End If
@@ -1455,6 +1456,7 @@ Class ConfiguracionC
             ' Muestra el formulario de confirmación
             Dim FormVersiones As New frmVersiones(obligatoria, contenido)
             FormVersiones.ShowDialog()
+            FormVersiones.Dispose()
 
             If Not RetornoFormulario Then
                 'No se ha clickado el boton de actualización
@@ -1539,6 +1541,7 @@ Class ConfiguracionC
                 FormPolitica.WindowState = FormWindowState.Normal
                 FormPolitica.StartPosition = FormStartPosition.CenterScreen
                 FormPolitica.ShowDialog()
+                FormPolitica.Dispose()
 
                 If Not RetornoFormulario Then
                     Instancia.CerrarAplicacion()
@@ -1691,6 +1694,7 @@ Class ConfiguracionC
       FormMensaje.WindowState = FormWindowState.Normal
       FormMensaje.StartPosition = FormStartPosition.CenterScreen
       FormMensaje.ShowDialog()
+      FormMensaje.Dispose()
 
     Catch ex As Exception
       Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message)

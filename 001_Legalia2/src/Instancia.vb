@@ -17,6 +17,9 @@ Module Instancia
 
     Public Sub Estado(ByVal TextoEstado As String)
         Try
+            ' After CerrarAplicacion no form is open: the status has no window to go to, and DoEvents
+            ' would take the message that ends the application.
+            If Application.OpenForms.Count = 0 Then Exit Sub
             frmMDIPrincipal.ToolStripStatusLabel.Text = TextoEstado
             ' DoEvents lets the status label repaint while the caller keeps the UI thread busy.
             Application.DoEvents()
@@ -39,7 +42,8 @@ Module Instancia
                 End If
             End If
 
-            For Each frm As Form In Application.OpenForms
+            ' A copy: each form closed leaves OpenForms, which may not change while it is walked.
+            For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
                 frm.Close()
             Next
 

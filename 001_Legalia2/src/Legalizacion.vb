@@ -1847,6 +1847,7 @@ Friend Class Legalizacion
             QueFormulario.WindowState = FormWindowState.Normal
             QueFormulario.StartPosition = FormStartPosition.CenterScreen
             QueFormulario.ShowDialog()
+            QueFormulario.Dispose()
             If MGeneral.RetornoFormulario = False Then
                 Exit Function
             End If
@@ -1874,6 +1875,7 @@ Friend Class Legalizacion
             QueFormulario.WindowState = FormWindowState.Normal
             QueFormulario.StartPosition = FormStartPosition.CenterScreen
             QueFormulario.ShowDialog()
+            QueFormulario.Dispose()
             If MGeneral.RetornoFormulario = False Then
                 Exit Function
             End If
@@ -1901,6 +1903,7 @@ Friend Class Legalizacion
                 QueFormulario.WindowState = FormWindowState.Normal
                 QueFormulario.StartPosition = FormStartPosition.CenterScreen
                 QueFormulario.ShowDialog()
+                QueFormulario.Dispose()
                 If MGeneral.RetornoFormulario = False Then
                     Exit Function
                 End If

@@ -688,6 +688,7 @@ Public Class frmEncriptacion
             MFE.WindowState = FormWindowState.Normal
             MFE.StartPosition = FormStartPosition.CenterScreen
             MFE.ShowDialog()
+            MFE.Dispose()
 
         Catch ex As Exception
             MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message)

@@ -419,9 +419,11 @@ Partial Public Class frmEntradaDatos
             If mlform.Modo = Legalizacion.enumModo.Recepcion Then
                 Dim frm As New frmEstadoLegalizacion With {.StartPosition = FormStartPosition.CenterScreen, .WindowState = FormWindowState.Normal}
                 frm.ShowDialog()
+                frm.Dispose()
             Else
                 Dim frm As New frmComprobarReglas With {.StartPosition = FormStartPosition.CenterScreen, .WindowState = FormWindowState.Normal}
                 frm.ShowDialog()
+                frm.Dispose()
             End If
 
             If campoponerfoco <> String.Empty Then
@@ -1024,6 +1026,7 @@ Partial Public Class frmEntradaDatos
                     fcarga.WindowState = FormWindowState.Normal
                     fcarga.StartPosition = FormStartPosition.CenterScreen
                     fcarga.ShowDialog()
+                    fcarga.Dispose()
                 End If
             End If
             ' A reception filing checks book fingerprints instead of listing books.
@@ -1032,6 +1035,7 @@ Partial Public Class frmEntradaDatos
                 fhuellas.StartPosition = FormStartPosition.CenterScreen
                 fhuellas.WindowState = FormWindowState.Normal
                 fhuellas.ShowDialog()
+                fhuellas.Dispose()
             End If
             ' Read-only and resend modes open the same book dialog as Normal mode but skip the
             ' save, since their data is not meant to change.
@@ -1043,6 +1047,7 @@ Partial Public Class frmEntradaDatos
                     fcarga.WindowState = FormWindowState.Normal
                     fcarga.StartPosition = FormStartPosition.CenterScreen
                     fcarga.ShowDialog()
+                    fcarga.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -1104,6 +1109,7 @@ Partial Public Class frmEntradaDatos
         fhuellas.WindowState = FormWindowState.Normal
         fhuellas.StartPosition = FormStartPosition.CenterScreen
         fhuellas.ShowDialog()
+        fhuellas.Dispose()
     End Sub
 
     ''' <summary>
@@ -1126,12 +1132,14 @@ Partial Public Class frmEntradaDatos
         Dim fnombre As New frmNombreZip
         fnombre.StartPosition = FormStartPosition.CenterScreen
         fnombre.ShowDialog()
+        Dim nombreZip As String = fnombre.txtNombreZip.Text
+        fnombre.Dispose()
         If Not RetornoFormulario Then Exit Sub
 
         ' The model shows its own errors.
         ' Two processes: the fingerprints, then the packing.
         IniciarProgreso(50, 50)
-        Dim resultado As Legalizacion.enumResultadoZip = mlform.GenerarZip(fnombre.txtNombreZip.Text & ".ZIP")
+        Dim resultado As Legalizacion.enumResultadoZip = mlform.GenerarZip(nombreZip & ".ZIP")
         FinalizarProgreso()
         If resultado <> Legalizacion.enumResultadoZip.Correcto Then Exit Sub
 
@@ -1142,6 +1150,7 @@ Partial Public Class frmEntradaDatos
         Dim fzip As New frmZipGenerado
         fzip.StartPosition = FormStartPosition.CenterScreen
         fzip.ShowDialog()
+        fzip.Dispose()
     End Sub
 
     ''' <summary>
@@ -1172,6 +1181,7 @@ Partial Public Class frmEntradaDatos
         Dim fprevio As New frmPrevioEnvio
         fprevio.StartPosition = FormStartPosition.CenterScreen
         fprevio.ShowDialog()
+        fprevio.Dispose()
         If Not RetornoFormulario Then Exit Sub
 
         Dim estadoAnterior As cDatos.eEstadoEnvio = mlform.Datos.EstadoeEnvio
@@ -1195,6 +1205,7 @@ Partial Public Class frmEntradaDatos
         fencriptacion.WindowState = FormWindowState.Normal
         fencriptacion.StartPosition = FormStartPosition.CenterScreen
         fencriptacion.ShowDialog()
+        fencriptacion.Dispose()
         If Not RetornoFormulario Then Exit Sub
 
         Dim nombres As String = String.Empty
@@ -1206,6 +1217,7 @@ Partial Public Class frmEntradaDatos
         fresultado.WindowState = FormWindowState.Normal
         fresultado.StartPosition = FormStartPosition.CenterScreen
         fresultado.ShowDialog()
+        fresultado.Dispose()
     End Sub
 
     ''' <summary>

@@ -257,6 +257,7 @@ Public Class frmEspecificarLibros
             MFE.WindowState = FormWindowState.Normal
             MFE.StartPosition = FormStartPosition.CenterScreen
             MFE.ShowDialog()
+            MFE.Dispose()
         End If
         Return Guardado
     End Function

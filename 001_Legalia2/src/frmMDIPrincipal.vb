@@ -83,6 +83,8 @@ Public Class frmMDIPrincipal
             ' Runs with the wait cursor because it rewrites the config file before the user can do
             ' anything.
             Configuracion.ActualizarVersion()
+            ' An update downloaded, or a mandatory one declined, has closed the application.
+            If IsDisposed Then Exit Sub
             Util.Utilidades.CursorEspera(Me, False)
 
             'Primero, que acepte la política de privacidad
@@ -105,6 +107,7 @@ Public Class frmMDIPrincipal
             Try
                 Dim frm As New frmAbrirLegalizacion With {.StartPosition = FormStartPosition.CenterScreen, .WindowState = FormWindowState.Normal}
                 frm.ShowDialog()
+                frm.Dispose()
             Catch ex As Exception
                 Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
             End Try
@@ -166,6 +169,7 @@ Public Class frmMDIPrincipal
         If forminstancia Is Nothing OrElse forminstancia.Cerrar() Then
             Dim frm As New frmNuevaLegalizacion With {.StartPosition = FormStartPosition.CenterScreen, .WindowState = FormWindowState.Normal}
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
     Private Sub NuevoToolStrip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NuevoToolStrip.Click
@@ -201,6 +205,7 @@ Public Class frmMDIPrincipal
             Try
                 Dim frm As New frmImportarLegalizacion With {.StartPosition = FormStartPosition.CenterScreen, .WindowState = FormWindowState.Normal}
                 frm.ShowDialog()
+                frm.Dispose()
             Catch ex As Exception
                 Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
             End Try
@@ -275,6 +280,7 @@ Public Class frmMDIPrincipal
         If forminstancia Is Nothing OrElse forminstancia.Guardar(True) Then
             Dim frm As New frmConfiguracion With {.WindowState = FormWindowState.Normal, .StartPosition = FormStartPosition.CenterScreen}
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -286,12 +292,14 @@ Public Class frmMDIPrincipal
         If forminstancia Is Nothing OrElse forminstancia.Cerrar() Then
             Dim frm As New frmRecepcionAbrir With {.WindowState = FormWindowState.Normal, .StartPosition = FormStartPosition.CenterScreen}
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
     Private Sub AcercaDeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AcercaDeToolStripMenuItem.Click
         Dim frm As New frmAcercaDe With {.WindowState = FormWindowState.Normal, .StartPosition = FormStartPosition.CenterScreen}
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -304,6 +312,7 @@ Public Class frmMDIPrincipal
         If forminstancia.Guardar(True) Then
             Dim frm As New frmDatosLegalizacion With {.WindowState = FormWindowState.Normal, .StartPosition = FormStartPosition.CenterScreen}
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -325,6 +334,7 @@ Public Class frmMDIPrincipal
                 ' submission, which only has to be saved first.
                 Dim frm As New frmEncriptacion(frmEncriptacion.eModoApertura.EncriptarManual) With {.WindowState = FormWindowState.Normal, .StartPosition = FormStartPosition.CenterScreen}
                 frm.ShowDialog()
+                frm.Dispose()
             End If
         Catch ex As Exception
             Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
@@ -348,6 +358,7 @@ Public Class frmMDIPrincipal
                 ' same save-first rule.
                 Dim frm As New frmEncriptacion(frmEncriptacion.eModoApertura.ConsultarVector) With {.WindowState = FormWindowState.Normal, .StartPosition = FormStartPosition.CenterScreen}
                 frm.ShowDialog()
+                frm.Dispose()
             End If
         Catch ex As Exception
             Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)

@@ -90,6 +90,31 @@ Public Class ArranqueYEncriptacionTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The program's start (My.Application.Run): the main window's first paint asks for the privacy
+    ''' policy, and "No acepto" ends the application: Run returns and nothing is saved. A run still
+    ''' going after 30 s can't be ended from here (its quit message is lost), so the process ends.
+    ''' </summary>
+    <Test>
+    Public Sub NoAceptarLaPoliticaDePrivacidadTerminaLaAplicacion()
+        Dim original = File.ReadAllBytes(FicheroConfiguracion)
+        Try
+            Using respuesta = ConDialogo(Of frmPoliticaPrivacidad)(Sub(f)
+                                                                       f.rbtRechazar.Checked = True
+                                                                       f.btnAceptar.PerformClick()
+                                                                   End Sub),
+                  limite As New Timer(Sub(o)
+                                          Console.Error.WriteLine("No acepto: la aplicación no ha terminado")
+                                          Environment.Exit(1)
+                                      End Sub, Nothing, 30000, Timeout.Infinite)
+                Global.Legalia2.My.MyProject.Application.Run(New String() {})
+            End Using
+            Assert.That(File.ReadAllBytes(FicheroConfiguracion), Iz.EqualTo(original))
+        Finally
+            File.WriteAllBytes(FicheroConfiguracion, original)
+        End Try
+    End Sub
+
     <Test>
     Public Sub AyudaAbreElPdfDeAyudaDelProgramaOAvisaSiFalta()
         ' A stand-in xdg-open records the document it is asked to open.

@@ -293,6 +293,32 @@ Public Class EntradaDatosTests
         Assert.That(Instancia.ObtenerInstanciaForm().txtFax.Text, Iz.EqualTo("910000001"))
     End Sub
 
+    ''' <summary>
+    ''' Formulario > Nuevo, Crear with no name (a message over the dialog), OK, Cancelar, three times:
+    ''' each dialog is disposed once it closes, so that the finalizer (which died laying out a closed
+    ''' dialog that owned the message box) has none of them left.
+    ''' </summary>
+    <Test>
+    Public Sub LosDialogosCerradosTrasUnMensajeSeLiberan()
+        Dim dialogos As New List(Of Form)
+        For i = 1 To 3
+            Responder(DialogResult.OK)
+            AlAbrirse("frmNuevaLegalizacion", Sub(f)
+                                                  dialogos.Add(f)
+                                                  CType(f, frmNuevaLegalizacion).btnCrear.PerformClick()
+                                                  CType(f, frmNuevaLegalizacion).btnCancelar.PerformClick()
+                                              End Sub)
+            Global.Legalia2.My.MyProject.Forms.frmMDIPrincipal.Nuevo()
+        Next
+        Assert.That(dialogos.Select(Function(d) d.IsDisposed), Iz.EqualTo({True, True, True}))
+        Assert.That(Instancia.ObtenerInstanciaForm(), Iz.Null)
+        dialogos.Clear()
+        For i = 1 To 3
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+        Next
+    End Sub
+
     <Test>
     Public Sub ComprobacionesDeLosCampos()
         Dim f = Abrir(CrearLegalizacion("CAMPOS"))
