@@ -746,7 +746,7 @@ Friend Class Legalizacion
             Datos.PathDatos = _PathDatos
             If Not System.IO.File.Exists(PathFicheroDesc) Then
                 Datos.Descripcion = _NombreDirectorioDatos
-                If System.IO.Directory.GetFiles(_PathDatos).Count(Function(f) f.EndsWith(".ZIP", StringComparison.OrdinalIgnoreCase)) >= 1 Then
+                If FicherosConExtension(_PathDatos, ".ZIP").Length >= 1 Then
                     Datos.Formato = kLegalizacion.enumFormato.Legalia2
                 Else
                     Datos.Formato = kLegalizacion.enumFormato.Legalia
@@ -2975,7 +2975,7 @@ Friend Class Legalizacion
                 Return enumResultadoZip.NoValida
             End If
             ' Si el fichero existe lo borramos
-            Dim ficheros() As String = Directory.GetFiles(_PathDatos).Where(Function(f) f.EndsWith(".ZIP", StringComparison.OrdinalIgnoreCase)).ToArray()
+            Dim ficheros() As String = FicherosConExtension(_PathDatos, ".ZIP")
             ' Every ZIP in the folder is deleted, not only the previous package, so the folder
             ' holds a single package. A ZIP that cannot be deleted aborts the whole generation.
             For Each ficheroDiezmil As String In ficheros

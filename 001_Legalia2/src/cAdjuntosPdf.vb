@@ -238,7 +238,7 @@ Friend Class cAdjuntosPdf
             _NumeroFicheros = 0
             If System.IO.Directory.Exists(_PathAdjuntos) = False Then Exit Sub 'No hay fichero de adjuntos
             ' Only the top folder is read. The extension matches in any case.
-            For Each FICHERO As String In System.IO.Directory.GetFiles(_PathAdjuntos, "*", System.IO.SearchOption.TopDirectoryOnly).Where(Function(f) f.EndsWith(".PDF", StringComparison.OrdinalIgnoreCase))
+            For Each FICHERO As String In FicherosConExtension(_PathAdjuntos, ".PDF")
                 _NumeroFicheros += 1
                 ReDim Preserve _Ficheros(_NumeroFicheros - 1)
                 _Ficheros(_NumeroFicheros - 1) = Nothing

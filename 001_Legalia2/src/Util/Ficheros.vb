@@ -285,6 +285,14 @@ Namespace Util
         End Function
 
         ''' <summary>
+        ''' The files of the folder (not its subfolders) whose extension, e.g. ".ZIP", matches in any
+        ''' case, as GetFiles does on Windows and not under Mono on Linux.
+        ''' </summary>
+        Public Shared Function FicherosConExtension(ByVal directorio As String, ByVal extension As String) As String()
+            Return Directory.GetFiles(directorio).Where(Function(f) f.EndsWith(extension, StringComparison.OrdinalIgnoreCase)).ToArray()
+        End Function
+
+        ''' <summary>
         ''' Returns False when the path has no folder part, when a file or folder already exists
         ''' there, or on any error. Missing parent folders are created first, and the new empty file
         ''' is closed before returning.
