@@ -183,8 +183,9 @@ Friend Class Batch
                     ' Copies the Batch node of this run under the root of the existing log file,
                     ' so the file gains one Batch node per run. The first argument receives the
                     ' nodes and the second supplies them.
-                    InsertaXmlenXml(nXmlLog, nXmlResumen)
-                    nManejoXml.xmlSave(par.Log, nXmlLog)
+                    If InsertaXmlenXml(nXmlLog, nXmlResumen) Then
+                        nManejoXml.xmlSave(par.Log, nXmlLog)
+                    End If
                 End If
             Catch ex1 As Exception
                 ' A failure while saving is only reported through GeneraError. The summary of this
@@ -240,7 +241,7 @@ Friend Class Batch
 
         Catch ex As Exception
             CreaAtributoNodoXml(nXmlLog, x, "Resultado", "0")
-            CreaAtributoNodoXml(nXmlLog, x, "TextoResultado", ErrorOcurrido.Descripcion)
+            CreaAtributoNodoXml(nXmlLog, x, "TextoResultado", "Excepción: " & ex.Message)
         Finally
             CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
         End Try
@@ -444,7 +445,7 @@ Friend Class Batch
 
             bResultado = True
         Catch ex As Exception
-
+            ErrorOcurrido.GeneraError(False, IdiomaC.enumMensajes.Excepcion, ex.Message, Nothing)
         End Try
 
         ' Returns False on any failure. Nodes appended before the failure stay in the target.
