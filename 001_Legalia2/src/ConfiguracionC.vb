@@ -1186,7 +1186,7 @@ Class ConfiguracionC
             _FicheroConfiguracion = String.Concat(_PathTrabajo, "\", _kNombreFicheroConfiguracion)
 
             If Not ModoBatch And Not CompruebaPathAuxiliar() Then
-                Idioma.MostrarMensaje(IdiomaC.enumMensajes.DirectorioAuxiliarNoValido, MessageBoxIcon.Error, MessageBoxButtons.OK, _PathTrabajo)
+                Idioma.MostrarMensaje(IdiomaC.enumMensajes.DirectorioAuxiliarNoValido, MessageBoxIcon.Error, MessageBoxButtons.OK, _PathAuxiliar)
                 If Environment.OSVersion.Version.Major >= 6 Then
                     Idioma.MostrarMensaje(IdiomaC.enumMensajes.EjecutarComoAdministrador, MessageBoxIcon.Information, MessageBoxButtons.OK)
                 End If
@@ -1295,11 +1295,14 @@ Class ConfiguracionC
         srmRequest.Timeout = 20000
         srmRequest.CachePolicy = New System.Net.Cache.RequestCachePolicy(System.Net.Cache.RequestCacheLevel.NoCacheNoStore)
 
-        Dim srmStream As System.IO.Stream = srmRequest.GetResponse().GetResponseStream()
-        Dim sreader As System.IO.StreamReader = New System.IO.StreamReader(srmStream, System.Text.Encoding.GetEncoding("ISO-8859-1"))
-        docxml.Load(sreader)
-        srmStream.Close()
-        sreader.Close()
+        Using srmResponse As System.Net.WebResponse = srmRequest.GetResponse()
+          Dim srmStream As System.IO.Stream = srmResponse.GetResponseStream()
+          Using sreader As System.IO.StreamReader = New System.IO.StreamReader(srmStream, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+            docxml.Load(sreader)
+            srmStream.Close()
+            sreader.Close()
+          End Using
+        End Using
       Catch ex As Exception
         Return RetVal
       End Try
