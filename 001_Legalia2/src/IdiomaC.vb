@@ -389,9 +389,10 @@ Friend Class IdiomaC
         End Try
     End Sub
     Private Sub SetToolTip(ByVal control As Control, ByVal texto As String)
-        ' Each call creates its own ToolTip component for the control.
+        ' Each call creates its own ToolTip component for the control, released when the control is disposed.
         Dim textotooltip As New ToolTip
         textotooltip.SetToolTip(control, texto)
+        AddHandler control.Disposed, Sub(sender As Object, e As EventArgs) textotooltip.Dispose()
     End Sub
     Public Sub CargarIdiomaListViews(ByVal objetoFormulario As Form, ByVal listview As ListView)
         Try
