@@ -1618,7 +1618,7 @@ Friend Class Legalizacion
             If indicefichero = 0 Then
                 If Not Libros(indicelibro).Ficheros(indicefichero).Numero = QueNumero Then
                     Libros(indicelibro).Ficheros(indicefichero).Numero = QueNumero
-                    RenombraFicherosLibro(indicelibro)
+                    If Not RenombraFicherosLibro(indicelibro) Then Exit Function
                     If (TieneQueEncriptar = True Or QuitoEncriptado = True) Then
                         MGeneral.Encriptacion.FicheroSalida = Libros(indicelibro).Ficheros(indicefichero).PathFichero
                     End If
@@ -1797,6 +1797,7 @@ Friend Class Legalizacion
                         Catch exc As Exception
                             ErrorOcurrido.GeneraError(_MostrarMensajes, IdiomaC.enumMensajes.RenombrarFicheroFallido, Libros(QueIndiceLibro).Ficheros(i).PathFichero, NombreFicheroNuevo)
                             ErrorRenombrado = True
+                            Continue For
                         End Try
                         Libros(QueIndiceLibro).Ficheros(i).PathFichero = System.IO.Path.Combine(_PathDatos, NombreFicheroNuevo)
                         Libros(QueIndiceLibro).Ficheros(i).NombreFichero = NombreFicheroNuevo
