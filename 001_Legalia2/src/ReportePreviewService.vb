@@ -178,6 +178,10 @@ nosigas:
     ''' Diagnostico.pdf is left behind.
     ''' </summary>
     Public Sub CargarReporteDiagnostico()
+        dsErroresPrimarios.Reset()
+        dsErroresImplicitos.Reset()
+        lstErroresPrimarios.Clear()
+        lstErroresSecundarios.Clear()
         dsErroresPrimarios.Columns.Add("Mensaje")
         dsErroresImplicitos.Columns.Add("Mensaje")
         ' Each table gets one empty row before any message, so neither is ever empty. With two
