@@ -191,13 +191,17 @@ Namespace Util
                 fsR.Close()
                 fsR = Nothing
 
-                ' The bytes are read as ISO-8859-1, re-encoded into the system ANSI code page and
-                ' decoded with that same code page. Characters the code page lacks come back
-                ' replaced.
-                buffer = System.Text.Encoding.Convert(
-                     System.Text.Encoding.GetEncoding("ISO_8859_1"), System.Text.Encoding.Default, buffer, 0, buffer.Length)
+                ' When no encoding is passed, the bytes are read as ISO-8859-1, re-encoded into the
+                ' system ANSI code page and decoded with that same code page. Characters the code
+                ' page lacks come back replaced.
+                If Not Formato.ValorNulo(endoding) Then
+                    cCAD = endoding.GetString(buffer, 0, buffer.Length)
+                Else
+                    buffer = System.Text.Encoding.Convert(
+                         System.Text.Encoding.GetEncoding("ISO_8859_1"), System.Text.Encoding.Default, buffer, 0, buffer.Length)
 
-                cCAD = System.Text.Encoding.Default.GetString(buffer, 0, buffer.Length)
+                    cCAD = System.Text.Encoding.Default.GetString(buffer, 0, buffer.Length)
+                End If
 
                 ret = True
 
@@ -224,10 +228,6 @@ Namespace Util
             Try
                 If Not FicheroExiste(rutaFichero) = ExistFicheroEnum.Existe Then Throw New Exception("La ruta especificada no es válida")
                 If Formato.ValorNulo(contenidoFichero) Then Exit Sub
-                ' FileMode.Truncate empties the file as it opens and throws if the file does not
-                ' exist, which is why existence is checked first.
-                writer = File.Open(rutaFichero, FileMode.Truncate, FileAccess.Write, FileShare.ReadWrite)
-
                 Try
                     Dim xmldoc As New XmlDocument()
                     xmldoc.XmlResolver = Nothing
@@ -235,6 +235,10 @@ Namespace Util
                     ok = True
                 Catch ex As Exception
                 End Try
+
+                ' FileMode.Truncate empties the file as it opens and throws if the file does not
+                ' exist, which is why existence is checked first.
+                writer = File.Open(rutaFichero, FileMode.Truncate, FileAccess.Write, FileShare.ReadWrite)
 
                 If ok Then contenidoFichero = Formato.FormatearXml(contenidoFichero)
                 ' The text is written in the system ANSI code page with no byte order mark.
@@ -565,6 +569,7 @@ Namespace Util
                 fwrite.Write(StringGuardar)
                 fwrite.Flush()
                 fwrite.Close()
+                ret = True
                 If SoloLectura Then
                     ret = Util.Ficheros.FicheroSoloLectura(FicheroDestino, SoloLectura)
                 End If
