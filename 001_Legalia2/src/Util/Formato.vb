@@ -315,9 +315,9 @@ Friend Class Formato
 
     Public Shared Function ValidaEmail(ByVal Email As String) As Boolean
         Try
-            ' The pattern has no anchors, so any string that contains an address-shaped part
-            ' passes. Nothing makes IsMatch throw, which returns False.
-            Dim emailCorrecto As New System.Text.RegularExpressions.Regex("[-0-9a-zA-Z.+_]+@[-0-9a-zA-Z.+_]+\.[a-zA-Z]{2,4}")
+            ' The pattern is anchored, so the whole string must be the address. Nothing makes
+            ' IsMatch throw, which returns False.
+            Dim emailCorrecto As New System.Text.RegularExpressions.Regex("^[-0-9a-zA-Z.+_]+@[-0-9a-zA-Z.+_]+\.[a-zA-Z]{2,}$")
             If Not emailCorrecto.IsMatch(Email) Then
                 Return False
             End If
@@ -512,8 +512,9 @@ Friend Class Formato
         ' province's SelectedValue must be the two-character prefix of the postal code, for
         ' example "08".
         If ValorNulo(txtCodigoPostal.Text) = False AndAlso Not cboProvincia.SelectedValue Is Nothing AndAlso ValorNulo(cboProvincia.SelectedValue.ToString) = False Then
-            ' The postal code text must have at least two characters, or Substring throws. There
-            ' is no Try in this method.
+            ' A postal code shorter than two characters matches no province. There is no Try in
+            ' this method.
+            If txtCodigoPostal.Text.Length < 2 Then Return False
             Dim cp As String = txtCodigoPostal.Text.Substring(0, 2)
             If cboProvincia.SelectedValue.ToString <> cp Then Return False
         End If
