@@ -10,8 +10,9 @@ Namespace Util
     ''' </summary>
     Friend Class ManejoXml
         ''' <summary>
-        ''' Shared by every call to ValidarEsquemaXml. Validador writes into it while Validate runs.
+        ''' One copy per thread, used by every call to ValidarEsquemaXml on that thread. Validador writes into it while Validate runs.
         ''' </summary>
+        <System.ThreadStatic()>
         Private Shared _resulValidaXml As sResulValidaPeticion
 
         Structure sResulValidaPeticion
