@@ -53,6 +53,7 @@ Namespace Util
             Dim Pos2Fin As Integer
             Dim Nodo As String
             Dim Cadena As String
+            Dim Desplazamiento As Integer
 
             LeeNodo = eAciertoFallo.Fallo
             ValorNodo = String.Empty
@@ -74,6 +75,7 @@ Namespace Util
                     If Not LeeNodoAux(Pos1, Pos2, Cadena, Nodo, Pos1Fin, Pos2Fin) Then
                         Exit Function
                     End If
+                    Desplazamiento = Desplazamiento + Pos1Fin
                 End If
             End While
 
@@ -94,9 +96,9 @@ Namespace Util
             ValorNodo = ValorSiNulo(ValorNodo)
 
             If QuitarLoLeido Then
-                ' Pos1 and Pos2Fin come from the last search, which was made on Cadena. They line
-                ' up with Cad only when the path had no outer segments.
-                Cad = Left(Cad, Pos1 - 1) & Right(Cad, Len(Cad) - Pos2Fin)
+                ' Pos1 and Pos2Fin come from the last search, which was made on Cadena.
+                ' Desplazamiento moves them onto Cad.
+                Cad = Left(Cad, Desplazamiento + Pos1 - 1) & Right(Cad, Len(Cad) - Desplazamiento - Pos2Fin)
             End If
 
             If Not Formato.ValorNulo(ValorNodo) Then LeeNodo = eAciertoFallo.Acierto
@@ -210,7 +212,8 @@ Namespace Util
                     Cadena = Cadena.Replace(_arrayCaracteresSustituir(i, 0), _arrayCaracteresSustituir(i, 1))
                 End If
                 If Operacion = eOperacion.Leer Then
-                    Cadena = Cadena.Replace(_arrayCaracteresSustituir(i, 1), _arrayCaracteresSustituir(i, 0))
+                    Cadena = Cadena.Replace(_arrayCaracteresSustituir(_arrayCaracteresSustituir.GetUpperBound(0) - i, 1),
+                                            _arrayCaracteresSustituir(_arrayCaracteresSustituir.GetUpperBound(0) - i, 0))
                 End If
             Next
 
@@ -254,7 +257,11 @@ Namespace Util
             If Trim(NombreNodo) = "" Then Exit Function
 
             i = InStr(1, Cad, "<" & NombreNodo, vbBinaryCompare)
+            While i > 0 AndAlso Mid(Cad, i + Len("<" & NombreNodo), 1) <> " " AndAlso Mid(Cad, i + Len("<" & NombreNodo), 1) <> ">"
+                i = InStr(i + 1, Cad, "<" & NombreNodo, vbBinaryCompare)
+            End While
             If Not i > 0 Then Exit Function
+            If Mid(Cad, i + Len("<" & NombreNodo), 1) = ">" Then Exit Function
             ' Skips "<" plus the name plus one more character, the space before the attributes.
             ' Example: '<n a="1">' gives 'a="1"'. This search is case-sensitive, unlike
             ' LeeNodoAux.
@@ -360,6 +367,7 @@ Namespace Util
                 Catch ex As Exception
                     ' Si hay error se ignora porque puede que no se hubiera creado o estubiera ya cerrado
                 End Try
+                If Sal IsNot Nothing Then Sal.Close()
 
             End Try
         End Function
