@@ -69,6 +69,7 @@ Class ZipUtil
                 vProgreso.SiguienteProceso(lngTotal, Idioma.ObtenerLiteral(IdiomaC.enumLiterales.DescomprimiendoZip))
             End If
             ' The archive is reopened because the first pass has already read it to the end.
+            If Not z Is Nothing Then z.Close()
             z = New ZipInputStream(File.OpenRead(zipFic))
             Dim entry As ZipEntry
             Do
@@ -80,42 +81,47 @@ Class ZipUtil
                 ' Only the file name is kept, so every entry lands directly in DirectorioDestino.
                 ' Two entries with the same name in different folders overwrite each other, and
                 ' the later one wins.
-                Dim filename As String = Path.Combine(DirectorioDestino, Path.GetFileName(entry.Name))
+                If Not entry.IsDirectory Then
+                    Dim filename As String = Path.Combine(DirectorioDestino, Path.GetFileName(entry.Name))
 
-                Dim fs As FileStream
+                    Dim fs As FileStream
 
-                Try
-                    ' File.Create truncates an existing file of the same name.
-                    fs = File.Create(filename)
-                Catch ex As DirectoryNotFoundException
-                    Directory.CreateDirectory(Path.GetDirectoryName(filename))
-                    fs = File.Create(filename)
-                End Try
+                    Try
+                        ' File.Create truncates an existing file of the same name.
+                        fs = File.Create(filename)
+                    Catch ex As DirectoryNotFoundException
+                        Directory.CreateDirectory(Path.GetDirectoryName(filename))
+                        fs = File.Create(filename)
+                    End Try
 
 
-                Dim size As Int32
-                ' VB array bounds are inclusive, so this buffer holds 1,048,577 bytes per read.
-                Dim data(1024 * 1024) As Byte
-                Do
-                    size = z.Read(data, 0, data.Length)
+                    Dim size As Int32
+                    ' VB array bounds are inclusive, so this buffer holds 1,048,577 bytes per read.
+                    Dim data(1024 * 1024) As Byte
+                    Try
+                        Do
+                            size = z.Read(data, 0, data.Length)
 
-                    If size > 0 Then
-                        fs.Write(data, 0, size)
-                        ' This counts uncompressed bytes across all entries, the same unit as
-                        ' lngTotal.
-                        lngAcumulado += size
-                        If Not vProgreso Is Nothing Then
-                            vProgreso.MostrarProgreso(lngAcumulado)
-                        End If
-                    Else
-                        Exit Do
-                    End If
-                Loop
-                fs.Close()
-                Dim fic As New FileInfo(filename)
-                ' This is set after fs.Close so that writing and closing the file do not overwrite
-                ' the restored entry date.
-                fic.LastWriteTime = entry.DateTime
+                            If size > 0 Then
+                                fs.Write(data, 0, size)
+                                ' This counts uncompressed bytes across all entries, the same unit as
+                                ' lngTotal.
+                                lngAcumulado += size
+                                If Not vProgreso Is Nothing Then
+                                    vProgreso.MostrarProgreso(lngAcumulado)
+                                End If
+                            Else
+                                Exit Do
+                            End If
+                        Loop
+                    Finally
+                        fs.Close()
+                    End Try
+                    Dim fic As New FileInfo(filename)
+                    ' This is set after fs.Close so that writing and closing the file do not overwrite
+                    ' the restored entry date.
+                    fic.LastWriteTime = entry.DateTime
+                End If
             Loop
 
             Retorno = True
@@ -124,8 +130,8 @@ Class ZipUtil
         Finally
             'cerrar el objeto ZipInputStream
             Try
-                z.Close()
-                z.Dispose()
+                If Not z Is Nothing Then z.Close()
+                If Not z Is Nothing Then z.Dispose()
                 z = Nothing
                 If (Not vProgreso Is Nothing) Then
                     vProgreso.ProcesoTerminado()
@@ -392,6 +398,7 @@ Class ZipUtil
             If (Not vProgreso Is Nothing) Then
                 vProgreso.SiguienteProceso(lngTotal, Idioma.ObtenerLiteral(IdiomaC.enumLiterales.DescomprimiendoZip))
             End If
+            If Not z Is Nothing Then z.Close()
             z = New ZipInputStream(File.OpenRead(zipFic))
             Dim entry As ZipEntry
             Do
@@ -418,20 +425,23 @@ Class ZipUtil
 
                     Dim size As Int32
                     Dim data(1024 * 1024) As Byte
-                    Do
-                        size = z.Read(data, 0, data.Length)
+                    Try
+                        Do
+                            size = z.Read(data, 0, data.Length)
 
-                        If size > 0 Then
-                            fs.Write(data, 0, size)
-                            lngAcumulado += size
-                            If Not vProgreso Is Nothing Then
-                                vProgreso.MostrarProgreso(lngAcumulado)
+                            If size > 0 Then
+                                fs.Write(data, 0, size)
+                                lngAcumulado += size
+                                If Not vProgreso Is Nothing Then
+                                    vProgreso.MostrarProgreso(lngAcumulado)
+                                End If
+                            Else
+                                Exit Do
                             End If
-                        Else
-                            Exit Do
-                        End If
-                    Loop
-                    fs.Close()
+                        Loop
+                    Finally
+                        fs.Close()
+                    End Try
                     Dim fic As New FileInfo(filename)
                     fic.LastWriteTime = entry.DateTime
                 End If
@@ -443,8 +453,8 @@ Class ZipUtil
         Finally
             'cerrar el objeto ZipInputStream
             Try
-                z.Close()
-                z.Dispose()
+                If Not z Is Nothing Then z.Close()
+                If Not z Is Nothing Then z.Dispose()
                 z = Nothing
                 If (Not vProgreso Is Nothing) Then
                     vProgreso.ProcesoTerminado()
