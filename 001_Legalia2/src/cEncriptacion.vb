@@ -180,7 +180,7 @@ Friend Class cEncriptacion
             longitudBytes = fsInput.Length
 
             If sizetotal = 0 Then
-                sizetotal = CInt(longitudBytes)
+                sizetotal = CInt(Math.Min(longitudBytes, CLng(Integer.MaxValue)))
                 sizeactual = 0
             Else
                 procesoCerrado = False
@@ -238,7 +238,7 @@ Friend Class cEncriptacion
                 leidosEnEstaVuelta = fsInput.Read(matrizBytes, 0, matrizBytes.Length)
                 oCryptoStream.Write(matrizBytes, 0, leidosEnEstaVuelta)
                 bytesTotalesLeidos = bytesTotalesLeidos + leidosEnEstaVuelta
-                sizeactual += leidosEnEstaVuelta
+                sizeactual = CInt(Math.Min(CLng(sizeactual) + leidosEnEstaVuelta, CLng(Integer.MaxValue)))
 
                 If Not vProgreso Is Nothing Then
                     vProgreso.MostrarProgreso(sizeactual)
@@ -432,6 +432,7 @@ Friend Class cEncriptacion
 
             AsignarParametrosEncriptacion = True
         Catch ex As Exception
+            CadError = ex.Message
             Return False
         End Try
     End Function
