@@ -1222,6 +1222,7 @@ Friend Class cFicheroLibro
             If IPrefijo = -1 Then Exit Sub
             ' asigna el prefijo
             ISufijo = NombreSinPath.IndexOf(".", IPrefijo)
+            If ISufijo = -1 Then ISufijo = NombreSinPath.Length
             _PrefijoNombre = NombreSinPath.Substring(0, IPrefijo)
             ' sufijo
             SufijoNumero = NombreSinPath.Substring(IPrefijo + 1, ISufijo - IPrefijo - 1)
@@ -1229,9 +1230,9 @@ Friend Class cFicheroLibro
             If IsNumeric(SufijoNumero) Then
                 _NumeroSegunNombre = CInt(SufijoNumero)
             End If
-            ' This passes the full _NombreFichero, not NombreSinPath. Any directory in the
-            ' name therefore stays in the text compared against the book type names.
-            _TipoLibroSegunNombre = cLibro.ObtenerTipoLibroSegunNombreFichero(_NombreFichero)
+            ' This passes NombreSinPath, so no directory in the name reaches the text compared
+            ' against the book type names.
+            _TipoLibroSegunNombre = cLibro.ObtenerTipoLibroSegunNombreFichero(NombreSinPath)
         Catch ex As Exception
             ' Rethrows as a plain Exception with the original message and its inner exception.
             ' Callers do not see the original exception type.
