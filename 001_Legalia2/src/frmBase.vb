@@ -83,8 +83,11 @@ Public Class frmBase
     Private Sub EscalarTipoDeFuente(ByVal ctrl As System.Windows.Forms.Control)
         For Each ctlHijo As System.Windows.Forms.Control In ctrl.Controls
             Dim newFuente As Font
-            newFuente = calcularFontSizeFuente(ctlHijo, ctlHijo.Font.Style)
-            ctlHijo.Font = newFuente
+            ' A nested child whose font is inherited from its container already picked up the new size.
+            If ctrl Is Me OrElse Not ctlHijo.Font Is ctrl.Font Then
+                newFuente = calcularFontSizeFuente(ctlHijo, ctlHijo.Font.Style)
+                ctlHijo.Font = newFuente
+            End If
             If (ctlHijo.HasChildren) Then
                 EscalarTipoDeFuente(ctlHijo)
             End If
