@@ -174,17 +174,18 @@ Public Class frmEncriptacion
 
         Try
 
-            Dim openFileDialog As New OpenFileDialog
+            Using openFileDialog As New OpenFileDialog
 
-            openFileDialog.Reset()
-            openFileDialog.Filter = kLegalizacion.DameCadenaExtensionesPermitidas(False)
-            If openFileDialog.ShowDialog() = DialogResult.OK Then
-                If CompruebaFicheroAEncriptar(IO.Path.GetFullPath(openFileDialog.FileName.ToString)) Then
-                    txtFichero.Text = IO.Path.GetFullPath(openFileDialog.FileName.ToString)
-                    EsDirectorioDeLegalizacion(txtFichero.Text)
-                    txtClave.Focus()
+                openFileDialog.Reset()
+                openFileDialog.Filter = kLegalizacion.DameCadenaExtensionesPermitidas(False)
+                If openFileDialog.ShowDialog() = DialogResult.OK Then
+                    If CompruebaFicheroAEncriptar(IO.Path.GetFullPath(openFileDialog.FileName.ToString)) Then
+                        txtFichero.Text = IO.Path.GetFullPath(openFileDialog.FileName.ToString)
+                        EsDirectorioDeLegalizacion(txtFichero.Text)
+                        txtClave.Focus()
+                    End If
                 End If
-            End If
+            End Using
 
         Catch ex As Exception
             MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message)
@@ -487,7 +488,14 @@ Public Class frmEncriptacion
                 If Util.Formato.ValorNulo(ExtensionEncriptacionActual) Then
                     Return False
                 End If
-                FicheroSalida = IO.Path.Combine(DirectorioSalida, NombreFicheroSalida & ExtensionEncriptacionActual)
+                If _ModoApertura = eModoApertura.DesEncriptarFicheroEnLaLegalizacion OrElse _ModoApertura = eModoApertura.DesEncriptarFicheroEnDirectorioAuxiliar Then
+                    ' Decryption writes the prefix followed by the name without its encryption extensions.
+                    Dim NombreDescifrado As String = String.Empty
+                    MGeneral.Encriptacion.ObtenerDatosEncriptacionSegunNombreFichero(FicheroOrigen, NombreDescifrado)
+                    FicheroSalida = IO.Path.Combine(DirectorioSalida, NombreFicheroSalida & NombreDescifrado)
+                Else
+                    FicheroSalida = IO.Path.Combine(DirectorioSalida, NombreFicheroSalida & ExtensionEncriptacionActual)
+                End If
                 If Util.Ficheros.FicheroExiste(FicheroSalida) = 0 Then
                     If MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroExistenteDeseaSobreescribir, MessageBoxIcon.Error, MessageBoxButtons.YesNo, FicheroSalida) = Windows.Forms.DialogResult.No Then
                         btnBuscar.Focus()
