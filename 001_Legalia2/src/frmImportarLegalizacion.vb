@@ -102,6 +102,7 @@ Public Class frmImportarLegalizacion
     Dim sPathDes As String
     Dim bImportandoDir, bImportandoZip As Boolean
     Dim sbLegOrigen As Legalizacion = Nothing
+    Dim bDirCreado As Boolean = False
 
     Dim sZipOrigen, ssDescomprimido As String
 
@@ -172,6 +173,7 @@ Public Class frmImportarLegalizacion
         Activar(False)
 
         IO.Directory.CreateDirectory(sNewPath)
+        bDirCreado = True
 
         sPathDes = txtRuta.Text
 
@@ -240,6 +242,7 @@ Public Class frmImportarLegalizacion
         sbLegOrigen = Nothing
 
         IO.Directory.CreateDirectory(sNewPath)
+        bDirCreado = True
         My.Computer.FileSystem.CopyDirectory(MGeneral.Configuracion.PathAuxiliar, sNewPath, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
 
       End If
@@ -332,9 +335,11 @@ Public Class frmImportarLegalizacion
 
       Call Me.Close()
     Catch ocex As OperationCanceledException
+      If bDirCreado Then BorraDirectorioCreado(sNewPath)
       MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ocex.Message, Nothing, Nothing)
       Exit Sub
     Catch ex As Exception
+      If bDirCreado Then BorraDirectorioCreado(sNewPath)
       MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
       Exit Sub
     Finally
@@ -350,6 +355,13 @@ Public Class frmImportarLegalizacion
 #End Region
 
 #Region " Eventos "
+
+  Private Sub BorraDirectorioCreado(ByVal sPath As String)
+    Try
+      If IO.Directory.Exists(sPath) Then IO.Directory.Delete(sPath, True)
+    Catch
+    End Try
+  End Sub
 
   Private Sub btnSelecRuta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelecRuta.Click
     SeleccionarRuta()
@@ -376,6 +388,7 @@ Public Class frmImportarLegalizacion
         sbFicheroZip = Path.GetFullPath(OpenFile.FileName.ToString)
 
         If Not CompruebaZip(sbFicheroZip) Then
+          txtRutaZip.Text = String.Empty
           Exit Sub
         End If
         txtRutaZip.Text = sbFicheroZip
