@@ -118,6 +118,8 @@ Public Class frmNuevaLegalizacion
                 ' Reached only after the entry form is open.
                 Me.Close()
 
+            Else
+                Idioma.MostrarMensaje(IdiomaC.enumMensajes.DirectorioInexistente, MessageBoxIcon.Error, MessageBoxButtons.OK, Configuracion.PathDatos)
             End If
 
         Catch ex As Exception
