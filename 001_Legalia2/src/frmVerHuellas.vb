@@ -49,8 +49,14 @@ Public Class frmVerHuellas
     Private Sub CargarLibroEnGrid(indicelibro As Integer, indicefichero As Integer)
         Dim id As Integer
         Try
-            id = kLegalizacion.DameIndiceDeTipoLibro(mlform.Libros(indicelibro).TipoLibro)
-            Dim li As New ListViewItem(kLegalizacion.Tiposlibros(id).Descripcion)
+            Dim descripcion As String = String.Empty
+            Try
+                id = kLegalizacion.DameIndiceDeTipoLibro(mlform.Libros(indicelibro).TipoLibro)
+                descripcion = kLegalizacion.Tiposlibros(id).Descripcion
+            Catch ex As Exception
+                Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
+            End Try
+            Dim li As New ListViewItem(descripcion)
             li.SubItems.Add(mlform.Libros(indicelibro).Ficheros(indicefichero).Numero.ToString)
             li.SubItems.Add(mlform.Libros(indicelibro).Ficheros(indicefichero).NombreFichero)
             li.SubItems.Add(mlform.Libros(indicelibro).Ficheros(indicefichero).Huella)
