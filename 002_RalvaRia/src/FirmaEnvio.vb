@@ -113,6 +113,8 @@ Public Class FirmaEnvio
         Catch ex As Exception
             Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorParametrosEntrada, ex.Message)
             Return False
+        Finally
+            clsDocEntrada.Dispose()
         End Try
         Return True
     End Function
@@ -456,7 +458,7 @@ Public Class FirmaEnvio
     End Function
 
     Private Function SolicitarTramite() As Boolean
-        Dim Servicio As cComunicaciones
+        Dim Servicio As cComunicaciones = Nothing
         Dim strXmleDocRespuestaSolicitud As String = String.Empty
         Dim caderror As String = String.Empty
 
@@ -481,6 +483,9 @@ Public Class FirmaEnvio
 
         Catch ex As Exception
             Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorSolicitarTramite, ex.Message)
+
+        Finally
+            If Servicio IsNot Nothing Then Servicio.Dispose()
 
         End Try
         Return False
@@ -586,9 +591,9 @@ Public Class FirmaEnvio
             Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorNoContemplado
 
             'Cargar parámetros de entrada
-            Tramite.ParametrosEntrada.CodigoAplicacion = CodigoAplicacion.ToUpper
+            Tramite.ParametrosEntrada.CodigoAplicacion = If(CodigoAplicacion Is Nothing, CodigoAplicacion, CodigoAplicacion.ToUpper)
             Tramite.ParametrosEntrada.VersionAplicacion = VersionAplicacion
-            Tramite.ParametrosEntrada.TipoSolicitud = TipoSolicitud.ToUpper
+            Tramite.ParametrosEntrada.TipoSolicitud = If(TipoSolicitud Is Nothing, TipoSolicitud, TipoSolicitud.ToUpper)
             Tramite.ParametrosEntrada.PathFicheroeDoc = PathFicheroeDoc
             Tramite.ParametrosEntrada.DobleCertificado = DobleCertificado
 
