@@ -198,6 +198,10 @@ Friend Class frmConfirmarEnvio
             cboPresentante.Focus()
             Exit Function
         End If
+        ' The selection follows the typed text when it names another item.
+        If Not String.Equals(cboPresentante.GetItemText(cboPresentante.SelectedItem), cboPresentante.Text, StringComparison.OrdinalIgnoreCase) Then
+            cboPresentante.SelectedIndex = cboPresentante.FindStringExact(cboPresentante.Text)
+        End If
 
         ' Presentante tiene datos de facturación?
         Dim indice = 0
@@ -406,14 +410,15 @@ Friend Class frmConfirmarEnvio
 				PonVisibilidad(txtPresentanteJuridicaDenominacion, True)
 			End If
 		End If
-		' Unlike the name boxes, the e-mail box is overwritten on every call, including when focus
-		' leaves the combo. The presenter's own address is used if present, otherwise the one from
-		' the eDoc.
+		' Like the name boxes, the e-mail box is prefilled only while it is empty. The presenter's
+		' own address is used if present, otherwise the one from the eDoc.
 		If presentante.PendienteCompletarCorreoElectronico Then
-            If Not Util.Formato.ValorNulo(presentante.Correo_Electronico) Then
-                txtPresentanteCorreoElectronico.Text = presentante.Correo_Electronico
-            Else
-                txtPresentanteCorreoElectronico.Text = Tramite.eDocEntrada.Identificacion_PresentanteCorreo_Electronico
+            If Util.Formato.ValorNulo(txtPresentanteCorreoElectronico.Text) Then
+                If Not Util.Formato.ValorNulo(presentante.Correo_Electronico) Then
+                    txtPresentanteCorreoElectronico.Text = presentante.Correo_Electronico
+                Else
+                    txtPresentanteCorreoElectronico.Text = Tramite.eDocEntrada.Identificacion_PresentanteCorreo_Electronico
+                End If
             End If
             PonVisibilidad(lblPresentanteCorreoElectronico, True)
             PonVisibilidad(txtPresentanteCorreoElectronico, True)
