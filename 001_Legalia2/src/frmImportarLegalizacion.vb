@@ -377,25 +377,26 @@ Public Class frmImportarLegalizacion
 
   Private Sub btnSelecRutaZip_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSelecRutaZip.Click
     Try
-      Dim OpenFile As New OpenFileDialog
+      Using OpenFile As New OpenFileDialog
 
-      OpenFile.Reset()
-      OpenFile.Filter = DameCadenaExtensionesImportarPermitidas()
+        OpenFile.Reset()
+        OpenFile.Filter = DameCadenaExtensionesImportarPermitidas()
 
-      If OpenFile.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If OpenFile.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-        Dim sbFicheroZip As String
-        sbFicheroZip = Path.GetFullPath(OpenFile.FileName.ToString)
+          Dim sbFicheroZip As String
+          sbFicheroZip = Path.GetFullPath(OpenFile.FileName.ToString)
 
-        If Not CompruebaZip(sbFicheroZip) Then
-          txtRutaZip.Text = String.Empty
-          Exit Sub
+          If Not CompruebaZip(sbFicheroZip) Then
+            txtRutaZip.Text = String.Empty
+            Exit Sub
+          End If
+          txtRutaZip.Text = sbFicheroZip
+          txtRuta.Text = String.Empty
+
+          txtNombreLega.Focus()
         End If
-        txtRutaZip.Text = sbFicheroZip
-        txtRuta.Text = String.Empty
-
-        txtNombreLega.Focus()
-      End If
+      End Using
     Catch ex As Exception
       MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
     End Try

@@ -180,17 +180,18 @@ Public Class frmProcesosBatch
     Private Function CargarFolderDialog(ByVal CaminoPorDefecto As String, ByVal CadenaExtensionesPermitidas As String) As String
         ' A save dialog is used so a log file that does not exist yet can be chosen. Its folder
         ' must exist.
-        Dim sfd As New SaveFileDialog
-        sfd.Reset()
-        sfd.Filter = CadenaExtensionesPermitidas
-        sfd.CheckPathExists = True
-        sfd.InitialDirectory = CaminoPorDefecto
-        If sfd.ShowDialog(Me) = DialogResult.OK Then
-            Return IO.Path.GetFullPath(sfd.FileName.ToString())
-        Else
-            ' On cancel the empty result leaves the current log path unchanged in the caller.
-            Return String.Empty
-        End If
+        Using sfd As New SaveFileDialog
+            sfd.Reset()
+            sfd.Filter = CadenaExtensionesPermitidas
+            sfd.CheckPathExists = True
+            sfd.InitialDirectory = CaminoPorDefecto
+            If sfd.ShowDialog(Me) = DialogResult.OK Then
+                Return IO.Path.GetFullPath(sfd.FileName.ToString())
+            Else
+                ' On cancel the empty result leaves the current log path unchanged in the caller.
+                Return String.Empty
+            End If
+        End Using
     End Function
 
     Private Sub btnSeleccionarFichero_Click(sender As Object, e As EventArgs) Handles btnSeleccionarFichero.Click

@@ -37,20 +37,21 @@ Public Class frmRecepcionAbrir
     Private Sub btnBuscar_Click(sender As Object, e As EventArgs) Handles btnBuscar.Click
 
         Try
-            Dim dlg As New OpenFileDialog
+            Using dlg As New OpenFileDialog
 
-            dlg.Reset()
+                dlg.Reset()
 
-            dlg.Filter = DameCadenaExtensionesRecepcionarPermitidas()
+                dlg.Filter = DameCadenaExtensionesRecepcionarPermitidas()
 
-            If dlg.ShowDialog = DialogResult.OK Then
+                If dlg.ShowDialog = DialogResult.OK Then
 
-                txtFichero.Text = Path.GetFullPath(dlg.FileName.ToString)
-                rutaFichero = Path.GetDirectoryName(dlg.FileName.ToString)
+                    txtFichero.Text = Path.GetFullPath(dlg.FileName.ToString)
+                    rutaFichero = Path.GetDirectoryName(dlg.FileName.ToString)
 
-                txtIdentificador.Focus()
+                    txtIdentificador.Focus()
 
-            End If
+                End If
+            End Using
 
         Catch ex As Exception
 
