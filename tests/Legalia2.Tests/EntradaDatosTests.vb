@@ -341,6 +341,10 @@ Public Class EntradaDatosTests
         Assert.That(f.ErrorProvider1.GetError(f.txtPresentanteNif), Iz.Empty)
         ' Closing validates the registry again, which would show its message
         f.cboRegistroMercantil.SelectedValue = "28"
+        ' The whole text must be the address, not only a part of it.
+        f.txtPresentanteEmail.Text = "juan perez@example.com"
+        f.Guardar(False)
+        Assert.That(f.ErrorProvider1.GetError(f.txtPresentanteEmail), Iz.EqualTo(Idioma.ObtenerLiteral(IdiomaC.enumLiterales.FormatoEmailIncorrecto)))
     End Sub
 
     <Test>

@@ -74,6 +74,33 @@ Public Class RecepcionTests
     End Sub
 
     <Test, Apartment(ApartmentState.STA)>
+    Public Sub UnZipConUnaCarpetaSeRecepcionaIgual()
+        ' Zip tools store each folder as an entry of its own, here an empty one beside the files.
+        Dim zip As String = GeneraZipSolicitud("CARPETA")
+        Dim conCarpeta As String = Path.Combine(Path.GetDirectoryName(zip), "CARPETA.ZIP")
+        Using origen As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip),
+              destino As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(conCarpeta))
+            destino.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry("ANEXOS/") With {.CompressionMethod = ICSharpCode.SharpZipLib.Zip.CompressionMethod.Stored, .Size = 0})
+            For Each entrada As ICSharpCode.SharpZipLib.Zip.ZipEntry In origen
+                destino.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry(entrada.Name) With {.Size = entrada.Size})
+                origen.GetInputStream(entrada).CopyTo(destino)
+            Next
+        End Using
+        ' A refusal's message box (Mono's MessageBoxForm) is closed, so the test fails instead of waiting.
+        Dim cerrarMensajes As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler cerrarMensajes.Tick, Sub() Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")?.Close()
+        cerrarMensajes.Start()
+        Try
+            RecepcionaZip(conCarpeta, "ENTRADA-2024-0003")
+            Assert.That(mlform.Datos.IdentificadorEntrada, Iz.EqualTo("ENTRADA-2024-0003"))
+            Assert.That(mlform.NumeroFicheros, Iz.EqualTo(2))
+        Finally
+            cerrarMensajes.Dispose()
+            Instancia.ObtenerInstanciaForm()?.CerrarForzando()
+        End Try
+    End Sub
+
+    <Test, Apartment(ApartmentState.STA)>
     Public Sub LaHuellaTecleadaSeCompruebaConLaCalculada()
         RecepcionaZip(GeneraZipSolicitud("HUELLAS"), "ENTRADA-2024-0002")
         Dim huellas As New frmEspecificarHuellas
