@@ -176,7 +176,7 @@ Friend Class Batch
                     ' If the log cannot be opened, a new file with a LegaliaLog root is created
                     ' and opened, matching the root used in the summary.
                     If Not nManejoXml.AbrirArchivoXML(nXmlLog, par.Log) Then
-                        If Util.Ficheros.FicheroExiste(par.Log) = False Then Util.Ficheros.FicheroBorra(par.Log)
+                        If Util.Ficheros.FicheroExiste(par.Log) = Util.Ficheros.ExistFicheroEnum.Existe Then Util.Ficheros.FicheroBorra(par.Log)
                         nManejoXml.CreaXmlSiNoExiste(par.Log, "LegaliaLog")
                         nManejoXml.AbrirArchivoXML(nXmlLog, par.Log)
                     End If

@@ -496,7 +496,7 @@ Public Class frmEncriptacion
                 Else
                     FicheroSalida = IO.Path.Combine(DirectorioSalida, NombreFicheroSalida & ExtensionEncriptacionActual)
                 End If
-                If Util.Ficheros.FicheroExiste(FicheroSalida) = 0 Then
+                If Util.Ficheros.FicheroExiste(FicheroSalida) = Util.Ficheros.ExistFicheroEnum.Existe Then
                     If MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.FicheroExistenteDeseaSobreescribir, MessageBoxIcon.Error, MessageBoxButtons.YesNo, FicheroSalida) = Windows.Forms.DialogResult.No Then
                         btnBuscar.Focus()
                         Return False
