@@ -30,7 +30,7 @@ Friend Class Batch
         nXmlResumen.AppendChild(rootNode)
         Dim nodoProceso As Xml.XmlNode
         nodoProceso = CreaNodoXml(nXmlResumen, rootNode, "Batch", String.Empty)
-        CreaAtributoNodoXml(nXmlResumen, nodoProceso, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+        CreaAtributoNodoXml(nXmlResumen, nodoProceso, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
 
         Try
 
@@ -169,7 +169,7 @@ Friend Class Batch
 
         Finally
             ' Fin is set before saving so it appears in the written log.
-            CreaAtributoNodoXml(nXmlResumen, nodoProceso, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+            CreaAtributoNodoXml(nXmlResumen, nodoProceso, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
             Try
                 'si debe salvar (oa only when refused for r=1)
                 If (CBool(par.Opcion) = True Or par.Raiz = True) And par.Opcion <> enumOpcionBatchParam.ob Then
@@ -204,7 +204,7 @@ Friend Class Batch
 
         Dim x As Xml.XmlNode
         x = CreaNodoXml(nXmlLog, nodoPadre, "Validar", String.Empty)
-        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         Try
             nLegalia = New Legalizacion(False, Legalizacion.enumModo.Normal)
             nLegalia.Carga(DirectorioDatos)
@@ -243,7 +243,7 @@ Friend Class Batch
             CreaAtributoNodoXml(nXmlLog, x, "Resultado", "0")
             CreaAtributoNodoXml(nXmlLog, x, "TextoResultado", "Excepción: " & ex.Message)
         Finally
-            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         End Try
 
         Return bResultado
@@ -255,7 +255,7 @@ Friend Class Batch
         Dim sError As String = String.Empty
 
         x = CreaNodoXml(nXmlLog, nodoPadre, "Eliminar", String.Empty)
-        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
 
         Try
             nLegalia = New Legalizacion(False, Legalizacion.enumModo.Normal)
@@ -278,7 +278,7 @@ Friend Class Batch
             CreaAtributoNodoXml(nXmlLog, x, "Resultado", "0")
             CreaAtributoNodoXml(nXmlLog, x, "TextoResultado", "Excepción: " & ex.Message)
         Finally
-            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         End Try
     End Sub
 
@@ -290,7 +290,7 @@ Friend Class Batch
         Dim x As Xml.XmlNode
 
         x = CreaNodoXml(nXmlLog, nodoPadre, "Zip", String.Empty)
-        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         Try
             mlform = New Legalizacion(False, Legalizacion.enumModo.Normal)
             If mlform.Carga(DirectorioDatos) Then
@@ -316,7 +316,7 @@ Friend Class Batch
             CreaAtributoNodoXml(nXmlLog, x, "Resultado", "0")
             CreaAtributoNodoXml(nXmlLog, x, "TextoResultado", "Excepción: " & ex.Message)
         Finally
-            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         End Try
 
 
@@ -348,7 +348,7 @@ Friend Class Batch
         Dim z As Xml.XmlNode
 
         x = CreaNodoXml(nXmlLog, nodoPadre, "Huellas", String.Empty)
-        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+        CreaAtributoNodoXml(nXmlLog, x, "Inicio", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         Try
             nLegalia = New Legalizacion(False, Legalizacion.enumModo.Normal)
             If nLegalia.Carga(DirectorioDatos) Then
@@ -378,7 +378,7 @@ Friend Class Batch
             CreaAtributoNodoXml(nXmlLog, x, "Resultado", "0")
             CreaAtributoNodoXml(nXmlLog, x, "TextoResultado", "Excepción: " & ex.Message)
         Finally
-            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss").ToString)
+            CreaAtributoNodoXml(nXmlLog, x, "Fin", Date.Now.ToString("dd/MM/yyyy HH:mm:ss"))
         End Try
 
     End Sub

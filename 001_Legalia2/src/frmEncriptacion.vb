@@ -179,8 +179,8 @@ Public Class frmEncriptacion
                 openFileDialog.Reset()
                 openFileDialog.Filter = kLegalizacion.DameCadenaExtensionesPermitidas(False)
                 If openFileDialog.ShowDialog() = DialogResult.OK Then
-                    If CompruebaFicheroAEncriptar(IO.Path.GetFullPath(openFileDialog.FileName.ToString)) Then
-                        txtFichero.Text = IO.Path.GetFullPath(openFileDialog.FileName.ToString)
+                    If CompruebaFicheroAEncriptar(IO.Path.GetFullPath(openFileDialog.FileName)) Then
+                        txtFichero.Text = IO.Path.GetFullPath(openFileDialog.FileName)
                         EsDirectorioDeLegalizacion(txtFichero.Text)
                         txtClave.Focus()
                     End If

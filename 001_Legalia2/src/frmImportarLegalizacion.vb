@@ -385,7 +385,7 @@ Public Class frmImportarLegalizacion
         If OpenFile.ShowDialog = Windows.Forms.DialogResult.OK Then
 
           Dim sbFicheroZip As String
-          sbFicheroZip = Path.GetFullPath(OpenFile.FileName.ToString)
+          sbFicheroZip = Path.GetFullPath(OpenFile.FileName)
 
           If Not CompruebaZip(sbFicheroZip) Then
             txtRutaZip.Text = String.Empty

@@ -210,7 +210,7 @@ Public Class frmPrevioEnvio
                 .Reset()
                 .Filter = $"{"AcrobatReader"} (.{"Pdf"})|*.{"Pdf"}"
                 ' A cancelled dialog leaves Insertar False and the grid unchanged.
-                If .ShowDialog(Me) = DialogResult.OK Then strPathFic = Path.GetFullPath(.FileName.ToString) Else Exit Function
+                If .ShowDialog(Me) = DialogResult.OK Then strPathFic = Path.GetFullPath(.FileName) Else Exit Function
             End With
 
             openDialog.Dispose()

@@ -186,7 +186,7 @@ Public Class frmProcesosBatch
             sfd.CheckPathExists = True
             sfd.InitialDirectory = CaminoPorDefecto
             If sfd.ShowDialog(Me) = DialogResult.OK Then
-                Return IO.Path.GetFullPath(sfd.FileName.ToString())
+                Return IO.Path.GetFullPath(sfd.FileName)
             Else
                 ' On cancel the empty result leaves the current log path unchanged in the caller.
                 Return String.Empty

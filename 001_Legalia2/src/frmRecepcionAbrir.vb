@@ -45,8 +45,8 @@ Public Class frmRecepcionAbrir
 
                 If dlg.ShowDialog = DialogResult.OK Then
 
-                    txtFichero.Text = Path.GetFullPath(dlg.FileName.ToString)
-                    rutaFichero = Path.GetDirectoryName(dlg.FileName.ToString)
+                    txtFichero.Text = Path.GetFullPath(dlg.FileName)
+                    rutaFichero = Path.GetDirectoryName(dlg.FileName)
 
                     txtIdentificador.Focus()
 
