@@ -80,7 +80,6 @@ Public Class FirmaEnvio
 
 
     Private Function ValidarEntrada() As Boolean
-        Dim clsDocEntrada As New cFirmaeDoc
         Dim caderror As String = String.Empty
 
         Try
@@ -113,8 +112,6 @@ Public Class FirmaEnvio
         Catch ex As Exception
             Tramite.AsignaRespuesta(eCodigoRespuesta.ErrorParametrosEntrada, ex.Message)
             Return False
-        Finally
-            clsDocEntrada.Dispose()
         End Try
         Return True
     End Function

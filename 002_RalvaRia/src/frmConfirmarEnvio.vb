@@ -139,8 +139,7 @@ Friend Class frmConfirmarEnvio
             ' SelectedIndex indexes Lista_Identificacion_Presentante directly, which holds because
             ' that list is the combo's DataSource.
             Tramite.IndiceListaIdentificacion_Presentante_Seleccionado = cboPresentante.SelectedIndex
-            Dim presentante As New ceDocIdentificacionPresentante
-            presentante = Tramite.Lista_Identificacion_Presentante(Tramite.IndiceListaIdentificacion_Presentante_Seleccionado)
+            Dim presentante As ceDocIdentificacionPresentante = Tramite.Lista_Identificacion_Presentante(Tramite.IndiceListaIdentificacion_Presentante_Seleccionado)
             ' Tipo_Personalidad "1" takes given name and surnames. Any other value takes the
             ' single denomination box.
             If presentante.PendienteCompletarNombre Then
@@ -214,10 +213,9 @@ Friend Class frmConfirmarEnvio
         End If
         ' Hay que informar campos presentante
 
-        Dim presentante As New ceDocIdentificacionPresentante
         ' SelectedItem is not Nothing at this point, because SeleccionaDatosFacturacion returned
         ' True above.
-        presentante = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante)
+        Dim presentante As ceDocIdentificacionPresentante = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante)
 
         If presentante.PendienteCompletarNombre Then
             If presentante.Tipo_Personalidad = "1" Then
@@ -291,7 +289,6 @@ Friend Class frmConfirmarEnvio
             Dim s As String = String.Empty
             ' The tooltip is cleared unless the text names a listed presenter.
             If cboPresentante.SelectedItem IsNot Nothing AndAlso TextoComboEnLaLista(cboPresentante) Then
-                Dim presentante As New ceDocIdentificacionPresentante
                 s = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante).DescripcionDetallada
             End If
             _TT.SetToolTip(cboPresentante, s)
@@ -453,8 +450,7 @@ Friend Class frmConfirmarEnvio
             Return False
         End If
 
-        Dim presentante As New ceDocIdentificacionPresentante
-        presentante = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante)
+        Dim presentante As ceDocIdentificacionPresentante = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante)
         Dim indiceDF As Integer = Tramite.DameIndiceDatosFacturacionPorCodAccesoNif(presentante.COD_ACCESONIF)
         If indiceDF > -1 Then
             Dim s = Tramite.eDocEntrada.Datos_Facturacion.Descripcion
@@ -471,8 +467,7 @@ Friend Class frmConfirmarEnvio
         _TT.SetToolTip(txtDatosFacturacion, String.Empty)
         ' Without a billing entry, the tooltip shows only the eDoc's detailed billing description.
         If cboPresentante.SelectedItem IsNot Nothing AndAlso TextoComboEnLaLista(cboPresentante) Then
-            Dim presentante As New ceDocIdentificacionPresentante
-            presentante = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante)
+            Dim presentante As ceDocIdentificacionPresentante = DirectCast(cboPresentante.SelectedItem, ceDocIdentificacionPresentante)
             Dim s As String
             s = Tramite.eDocEntrada.Datos_Facturacion.DescripcionDetallada
             Dim indiceDF As Integer = Tramite.DameIndiceDatosFacturacionPorCodAccesoNif(presentante.COD_ACCESONIF)
