@@ -588,9 +588,9 @@ Public Class FirmaEnvio
             Tramite.CodigoRespuesta = eCodigoRespuesta.ErrorNoContemplado
 
             'Cargar parámetros de entrada
-            Tramite.ParametrosEntrada.CodigoAplicacion = If(CodigoAplicacion Is Nothing, CodigoAplicacion, CodigoAplicacion.ToUpper)
+            Tramite.ParametrosEntrada.CodigoAplicacion = CodigoAplicacion?.ToUpper
             Tramite.ParametrosEntrada.VersionAplicacion = VersionAplicacion
-            Tramite.ParametrosEntrada.TipoSolicitud = If(TipoSolicitud Is Nothing, TipoSolicitud, TipoSolicitud.ToUpper)
+            Tramite.ParametrosEntrada.TipoSolicitud = TipoSolicitud?.ToUpper
             Tramite.ParametrosEntrada.PathFicheroeDoc = PathFicheroeDoc
             Tramite.ParametrosEntrada.DobleCertificado = DobleCertificado
 
