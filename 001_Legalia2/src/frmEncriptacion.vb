@@ -353,8 +353,8 @@ Public Class frmEncriptacion
         Try
             Dim ComprueboFichero As Boolean
             Dim ComprueboClave As Boolean
-            Dim ComprueboConfimacionClave As Boolean
-            Dim ComrpuebaVector As Boolean
+            Dim ComprueboConfirmacionClave As Boolean
+            Dim ComprueboVector As Boolean
             Dim ComprueboAlgoritmoEncriptacion As Boolean
             Dim ComprueboModoEncriptacion As Boolean
             Dim MensError As String
@@ -365,8 +365,8 @@ Public Class frmEncriptacion
 
             ComprueboFichero = True
             ComprueboClave = True
-            ComprueboConfimacionClave = True
-            ComrpuebaVector = True
+            ComprueboConfirmacionClave = True
+            ComprueboVector = True
             ComprueboAlgoritmoEncriptacion = True
             ComprueboModoEncriptacion = True
             MensError = String.Empty
@@ -381,10 +381,10 @@ Public Class frmEncriptacion
                 ' and overwrite checks are skipped.
                 Case eModoApertura.EncriptarTodosLosLibros
                     ComprueboFichero = False
-                    ComrpuebaVector = False
+                    ComprueboVector = False
                 Case eModoApertura.ConsultarVector
                     ComprueboFichero = False
-                    ComrpuebaVector = False
+                    ComprueboVector = False
                 Case eModoApertura.EncriptarManual
                 Case eModoApertura.EncriptarFicheroEnLaLegalizacion
 
@@ -457,7 +457,7 @@ Public Class frmEncriptacion
 
             End If
 
-            If ComprueboConfimacionClave Then
+            If ComprueboConfirmacionClave Then
                 ' With the password shown in clear text the confirmation box is hidden, so
                 ' matching is not required.
                 If Not chkMostrarClave.Checked Then
@@ -478,7 +478,7 @@ Public Class frmEncriptacion
             ' C:\Libros\Diario.xls in manual mode gives directory C:\Libros, name Diario.xls, and
             ' output C:\Libros\Diario.xls followed by the extension for the chosen algorithm and
             ' mode.
-            If ComrpuebaVector Then
+            If ComprueboVector Then
                 CalcularFicherosEntradaSalida(FicheroOrigen, DirectorioSalida, NombreFicheroSalida)
 
                 Dim FicheroSalida As String

@@ -170,7 +170,7 @@ Namespace Util
         ''' Returns False with cCAD empty when the file cannot be opened or read. An empty file
         ''' returns True and an empty string.
         ''' </summary>
-        Public Shared Function FicheroACadena(ByVal cFichero As String, ByVal endoding As System.Text.Encoding, ByRef cCAD As String) As Boolean
+        Public Shared Function FicheroACadena(ByVal cFichero As String, ByVal encoding As System.Text.Encoding, ByRef cCAD As String) As Boolean
 
 
             Dim fsR As FileStream
@@ -194,8 +194,8 @@ Namespace Util
                 ' When no encoding is passed, the bytes are read as ISO-8859-1, re-encoded into the
                 ' system ANSI code page and decoded with that same code page. Characters the code
                 ' page lacks come back replaced.
-                If Not Formato.ValorNulo(endoding) Then
-                    cCAD = endoding.GetString(buffer, 0, buffer.Length)
+                If Not Formato.ValorNulo(encoding) Then
+                    cCAD = encoding.GetString(buffer, 0, buffer.Length)
                 Else
                     buffer = System.Text.Encoding.Convert(
                          System.Text.Encoding.GetEncoding("ISO_8859_1"), System.Text.Encoding.Default, buffer, 0, buffer.Length)
