@@ -335,11 +335,11 @@ Public Class frmImportarLegalizacion
 
       Call Me.Close()
     Catch ocex As OperationCanceledException
-      If bDirCreado Then BorraDirectorioCreado(sNewPath)
+      If bDirCreado Then Util.Ficheros.DirectorioBorra(sNewPath, True)
       MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ocex.Message, Nothing, Nothing)
       Exit Sub
     Catch ex As Exception
-      If bDirCreado Then BorraDirectorioCreado(sNewPath)
+      If bDirCreado Then Util.Ficheros.DirectorioBorra(sNewPath, True)
       MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.Excepcion, MessageBoxIcon.Error, MessageBoxButtons.OK, ex.Message, Nothing, Nothing)
       Exit Sub
     Finally
@@ -355,13 +355,6 @@ Public Class frmImportarLegalizacion
 #End Region
 
 #Region " Eventos "
-
-  Private Sub BorraDirectorioCreado(ByVal sPath As String)
-    Try
-      If IO.Directory.Exists(sPath) Then IO.Directory.Delete(sPath, True)
-    Catch
-    End Try
-  End Sub
 
   Private Sub btnSelecRuta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelecRuta.Click
     SeleccionarRuta()
