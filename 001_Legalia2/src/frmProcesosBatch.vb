@@ -66,11 +66,12 @@ Public Class frmProcesosBatch
     Private Sub CalculaCommand()
         Try
             If CheckedOpcion.CheckedItems.Count > 0 Then
-                ' This reads the highlighted item as the chosen option. It relies on CheckOnClick
-                ' making a click both select and check.
-                If CheckedOpcion.SelectedItem.ToString().Substring(0, 2) = "oe" Then
-                    ' If deletion is declined, every check and the command are cleared, so "oe"
-                    ' never stays ready without a confirmation.
+                ' The checked item is the chosen option; the highlight may be elsewhere after the
+                ' arrow keys.
+                If CheckedOpcion.CheckedItems(0).ToString().Substring(0, 2) = "oe" AndAlso Not txtCommand.Text.StartsWith("o=oe") Then
+                    ' Asked once, when deletion is chosen; a command already built for it keeps that
+                    ' answer. If deletion is declined, every check and the command are cleared, so
+                    ' "oe" never stays ready without a confirmation.
                     If MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.BatchSeleccionandoEliminar, MessageBoxIcon.Question, MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.No Then
                         For i = 0 To CheckedOpcion.Items.Count - 1
                             CheckedOpcion.SetItemChecked(i, False)
@@ -82,12 +83,12 @@ Public Class frmProcesosBatch
 
                 ' The first two characters of the item text are the option code. For example, "oh
                 ' Generar Huellas" gives o=oh.
-                txtCommand.Text = "o=" + Me.CheckedOpcion.SelectedItem.ToString().Substring(0, 2)
+                txtCommand.Text = "o=" + Me.CheckedOpcion.CheckedItems(0).ToString().Substring(0, 2)
                 ' Quoting keeps a path with spaces as one argument, e.g. c="C:\Mis Datos".
                 txtCommand.Text = txtCommand.Text + " c=" + """" + Me.txtDirectorio.Text + """"
                 ' Open (oa) takes no log, so l= is left out. The notice after launching is skipped
                 ' for it too.
-                If CheckedOpcion.SelectedItem.ToString().Substring(0, 2) <> "oa" Then
+                If CheckedOpcion.CheckedItems(0).ToString().Substring(0, 2) <> "oa" Then
                     txtCommand.Text = txtCommand.Text + " l=" + """" + Me.txtLog.Text + """"
                 End If
                 If rdbraizno.Checked = True Then
@@ -119,16 +120,16 @@ Public Class frmProcesosBatch
     Private Sub btnEjecutar_Click(sender As Object, e As EventArgs) Handles btnEjecutar.Click
         Try
             If txtCommand.Text <> String.Empty Then
-                If CheckedOpcion.SelectedItems.Count > 0 Then
+                If CheckedOpcion.CheckedItems.Count > 0 Then
                     ' Deletion is confirmed again at run time, because the command may have been
                     ' built long before.
-                    If CheckedOpcion.SelectedItem.ToString().Substring(0, 2) = "oe" Then
+                    If CheckedOpcion.CheckedItems(0).ToString().Substring(0, 2) = "oe" Then
                         If MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.BatchSeleccionandoEliminar, MessageBoxIcon.Question, MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.No Then
                             Exit Sub
                         End If
                     End If
                 End If
-                If CheckedOpcion.SelectedItem.ToString().Substring(0, 2) = "oa" Then
+                If CheckedOpcion.CheckedItems(0).ToString().Substring(0, 2) = "oa" Then
                     If rdbraizsi.Checked Then
                         MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.BatchAbrirRaizLegalizaciones, MessageBoxIcon.Information, MessageBoxButtons.OK)
                     End If
@@ -138,7 +139,7 @@ Public Class frmProcesosBatch
                 ' text as arguments. It is not waited for.
                 Process.Start(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName, Me.txtCommand.Text)
 
-                If CheckedOpcion.SelectedItem.ToString().Substring(0, 2) <> "oa" Then
+                If CheckedOpcion.CheckedItems(0).ToString().Substring(0, 2) <> "oa" Then
                     MGeneral.Idioma.MostrarMensaje(IdiomaC.enumMensajes.BatchGenerandoLog, MessageBoxIcon.Information, MessageBoxButtons.OK)
                 End If
                 My.Application.DoEvents()

@@ -163,7 +163,7 @@ Public Class BatchTests
         Assert.That(batch.Attributes("TextoResultado").Value, Does.Contain("no es compatible con una ruta raíz"))
     End Sub
 
-    <Test>
+    <Test, Apartment(ApartmentState.STA)>
     Public Sub ProcesosBatchPideElFormularioALaVentanaPrincipal()
         Try
             Assert.That(Ejecutar("o=ob"), Iz.False)
@@ -171,6 +171,28 @@ Public Class BatchTests
         Finally
             BatchAbrirForm = String.Empty
         End Try
+
+        ' In the form, Eliminar is confirmed once when it is checked (Yes), not again as the year is
+        ' typed; the highlight moved to Validar by the arrow keys leaves the command on Eliminar.
+        Dim preguntas As Integer = 0
+        Using f As New frmProcesosBatch, t As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each m As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray
+                                       If m.GetType.Name = "MessageBoxForm" Then
+                                           preguntas += 1
+                                           m.DialogResult = Windows.Forms.DialogResult.Yes
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            f.Show()
+            f.CheckedOpcion.SetItemChecked(4, True)
+            f.CheckedOpcion.SelectedIndex = 4
+            f.txtEjercicio.Text = "2023"
+            f.CheckedOpcion.SelectedIndex = 1
+            Assert.That(preguntas, Iz.EqualTo(1))
+            Assert.That(f.txtCommand.Text, Does.StartWith("o=oe c=").And.EndsWith(" e=2023"))
+        End Using
     End Sub
 
     <Test, Apartment(ApartmentState.STA)>
