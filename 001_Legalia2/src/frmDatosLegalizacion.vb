@@ -103,17 +103,18 @@ Public Class frmDatosLegalizacion
                 Exit Sub
             End If
 
-            'Mover el directorio de datos a otro directorio
-            System.IO.Directory.Move(PathAntiguo, nuevoPath)
-
-            ' The folder has already been moved, so the open entry form is closed and a fresh one
-            ' is opened on the new path.
+            ' The open entry form is closed before the folder moves, so that its pending changes
+            ' are saved to the folder it points at, and a refusal leaves the folder where it is.
+            ' A fresh form is opened on the new path.
             Dim objForm As frmEntradaDatos = Instancia.ObtenerInstanciaForm
             If Not objForm Is Nothing Then
                 If Not objForm.Cerrar Then
                     Exit Sub
                 End If
             End If
+
+            'Mover el directorio de datos a otro directorio
+            System.IO.Directory.Move(PathAntiguo, nuevoPath)
 
             Dim lForm = Instancia.ObtenerNuevaInstanciaForm
             lForm.MdiParent = frmMDIPrincipal
