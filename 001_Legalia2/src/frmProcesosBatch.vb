@@ -222,6 +222,14 @@ Public Class frmProcesosBatch
     End Sub
 
     ''' <summary>
+    ''' The space bar checks or unchecks the highlighted option without a selection change, so the
+    ''' command is rebuilt once the key is released and the new state is stored.
+    ''' </summary>
+    Private Sub CheckedOpcion_KeyUp(sender As Object, e As KeyEventArgs) Handles CheckedOpcion.KeyUp
+        If e.KeyCode = Keys.Space Then Me.CalculaCommand()
+    End Sub
+
+    ''' <summary>
     ''' Keeps at most one option checked. NewValue is the state about to be applied, so the other
     ''' items are cleared before this one shows as checked. Those nested unchecks arrive as
     ''' Unchecked and skip the loop.

@@ -192,6 +192,10 @@ Public Class BatchTests
             f.CheckedOpcion.SelectedIndex = 1
             Assert.That(preguntas, Iz.EqualTo(1))
             Assert.That(f.txtCommand.Text, Does.StartWith("o=oe c=").And.EndsWith(" e=2023"))
+            ' The space bar then checks Validar, and the command follows it.
+            f.CheckedOpcion.SetItemChecked(1, True)
+            GetType(Windows.Forms.Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.CheckedOpcion, {New Windows.Forms.KeyEventArgs(Windows.Forms.Keys.Space)})
+            Assert.That(f.txtCommand.Text, Does.StartWith("o=ov c="))
         End Using
     End Sub
 
